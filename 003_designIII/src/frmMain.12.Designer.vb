@@ -1,0 +1,57 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator76 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnPrintCDF As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator77 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tabPrint As DevComponents.DotNetBar.TabItem
+    Friend WithEvents tsbtnPrintBW As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabControlPanel9 As DevComponents.DotNetBar.TabControlPanel
+    Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbtnStoreRegister As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator78 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnRecall As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tabStoreRecall As DevComponents.DotNetBar.TabItem
+    Friend WithEvents ToolStripSeparator79 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnStoreByName As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator80 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbntRecallName As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator81 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator82 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton10 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator84 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton12 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton13 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator85 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator86 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiPulseCrit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PanelDockContainer5 As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents DockContainerItem1 As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents ButtonItem15 As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItem16 As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents SliderItem1 As DevComponents.DotNetBar.SliderItem
+    Friend WithEvents ToolStrip4 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator87 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsBtnAutoMeasure As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator88 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiCopyAutoMeasureData As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator89 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents pgAutoMeasure As System.Windows.Forms.PropertyGrid
+    Friend WithEvents ToolStripButton8 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents QuickStartGuideToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductManualToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents hlpProvider As System.Windows.Forms.HelpProvider
+    Friend WithEvents ToolStripSeparator90 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsBtnSetTimeOut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator91 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton14 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton11 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents PanoramicTraceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MeasurementTraceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator83 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator92 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiMrkrCntr As ToolStripMenuItem
+    Friend WithEvents tsmiMkrHighest As ToolStripMenuItem
+    Friend WithEvents tsmiMkrLowest As ToolStripMenuItem
+    Friend WithEvents tsmiMkrNxtHighest As ToolStripMenuItem
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuTrgExtTTL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator39 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnTrgLvl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTrgEdge As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuTrgEdgePos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTrgEdgeNeg As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator41 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTrgMode As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuTrgModeCont As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTrgModeSngl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator40 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnSngSweep As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDelay As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabItem4 As DevComponents.DotNetBar.TabItem
+    Friend WithEvents TabControlPanel1 As DevComponents.DotNetBar.TabControlPanel
+    Friend WithEvents tsAveraging As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuAvg As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuAvgOff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAvgAutoReset As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAvgMnlReset As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cboAverages As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents btnAvgReset As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents cboFilter As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel4 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents cboPoles As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents TabItem3 As DevComponents.DotNetBar.TabItem
+    Friend WithEvents tsBtnHideMenus As ToolStripButton
+    Friend WithEvents TabItem5 As DevComponents.DotNetBar.TabItem
+    Friend WithEvents Bar5 As DevComponents.DotNetBar.Bar
+    Friend WithEvents Bar6 As DevComponents.DotNetBar.Bar
+    Friend WithEvents PanelEx1 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents DockContainerItem5 As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents mnuGateMeasA As ToolStripDropDownButton
+    Friend WithEvents mnuOffA As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator42 As ToolStripSeparator
+    Friend WithEvents mnuRTA As ToolStripMenuItem
+    Friend WithEvents mnuFTA As ToolStripMenuItem
+    Friend WithEvents mnuPWA As ToolStripMenuItem
+    Friend WithEvents mnuPRTA As ToolStripMenuItem
+    Friend WithEvents mnuFreqA As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Friend WithEvents mnuDCA As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As ToolStripSeparator
+    Friend WithEvents mnuPlsPwrA As ToolStripMenuItem
+    Friend WithEvents mnuPkPwrA As ToolStripMenuItem
+End Class

@@ -1,0 +1,50 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuAvgPwrA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCFA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As ToolStripSeparator
+    Friend WithEvents mnuDroopA As ToolStripMenuItem
+    Friend WithEvents mnuOSA As ToolStripMenuItem
+    Friend WithEvents measA As ToolStripTextBox
+    Friend WithEvents mnuGateMeasB As ToolStripDropDownButton
+    Friend WithEvents mnuOffB As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator43 As ToolStripSeparator
+    Friend WithEvents mnuRTB As ToolStripMenuItem
+    Friend WithEvents mnuFTB As ToolStripMenuItem
+    Friend WithEvents mnuPWB As ToolStripMenuItem
+    Friend WithEvents mnuPRTB As ToolStripMenuItem
+    Friend WithEvents mnuFreqB As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+    Friend WithEvents mnuDCB As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As ToolStripSeparator
+    Friend WithEvents mnuPlsPwrB As ToolStripMenuItem
+    Friend WithEvents mnuPkPwrB As ToolStripMenuItem
+    Friend WithEvents mnuAvgPwrB As ToolStripMenuItem
+    Friend WithEvents mnuCFB As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As ToolStripSeparator
+    Friend WithEvents mnuDroopB As ToolStripMenuItem
+    Friend WithEvents mnuOSB As ToolStripMenuItem
+    Friend WithEvents measB As ToolStripTextBox
+    Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
+    Friend WithEvents mnuGateMeasC As ToolStripDropDownButton
+    Friend WithEvents mnuOffC As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripSeparator
+    Friend WithEvents mnuRTC As ToolStripMenuItem
+    Friend WithEvents mnuFTC As ToolStripMenuItem
+    Friend WithEvents mnuPWC As ToolStripMenuItem
+    Friend WithEvents mnuPRTC As ToolStripMenuItem
+    Friend WithEvents mnuFreqC As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator29 As ToolStripSeparator
+    Friend WithEvents mnuDCC As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As ToolStripSeparator
+    Friend WithEvents mnuPlsPwrC As ToolStripMenuItem
+    Friend WithEvents mnuPkPwrC As ToolStripMenuItem
+    Friend WithEvents mnuAvgPwrC As ToolStripMenuItem
+    Friend WithEvents mnuCFC As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As ToolStripSeparator
+    Friend WithEvents mnuDroopC As ToolStripMenuItem
+    Friend WithEvents mnuOSC As ToolStripMenuItem
+    Friend WithEvents measC As ToolStripTextBox
+    Friend WithEvents ToolStripSeparator31 As ToolStripSeparator
+End Class

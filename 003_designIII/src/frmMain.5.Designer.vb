@@ -1,0 +1,51 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuGateMeasD As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuOffD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator32 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRTD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFTD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPWD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPRTD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFreqD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator33 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDCD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuPlsPwrD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPkPwrD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAvgPwrD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCFD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator36 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDroopD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOSD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents measD As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents mnuGateMeasE As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuOffE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator46 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRTE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFTE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPWE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPRTE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFreqE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator47 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDCE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator48 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuPlsPwrE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPkPwrE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAvgPwrE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCFE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator49 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDroopE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOSE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents measE As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents tmrMeas As System.Windows.Forms.Timer
+    Friend WithEvents imgToolBar As System.Windows.Forms.ImageList
+    Friend WithEvents clrGridAndBackGround As System.Windows.Forms.ColorDialog
+    Friend WithEvents tmrPan As System.Windows.Forms.Timer
+    Friend WithEvents tmrNudge As System.Windows.Forms.Timer
+    Friend WithEvents dlgFont As System.Windows.Forms.FontDialog
+    Friend WithEvents ButtonItem1 As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mnuSpan1 As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mnuSpan2 As DevComponents.DotNetBar.ButtonItem
+End Class

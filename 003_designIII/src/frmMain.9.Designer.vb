@@ -1,0 +1,51 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tsmiBW As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tabDisplay As DevComponents.DotNetBar.TabItem
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator63 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsmiYellow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator61 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator62 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButton2 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents DisplayBackColorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TraceColorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiGridColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TextNotationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HighlightColorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HighlightOpacityToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator64 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator65 As ToolStripSeparator
+    Friend WithEvents tsBtnGridOnOff As ToolStripButton
+    Friend WithEvents ToolStripSeparator66 As ToolStripSeparator
+    Friend WithEvents tsbtnMenusOnOff As ToolStripButton
+    Friend WithEvents tmrSingleSweep As Timer
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator68 As ToolStripSeparator
+    Friend WithEvents ToolStripButton7 As ToolStripSplitButton
+    Friend WithEvents tsmiTriggerOutEnabled As ToolStripMenuItem
+    Friend WithEvents tsmiTriggerOutInverted As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As ToolStripSeparator
+    Friend WithEvents PowerSetToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TimeFrequencySetToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents mnuPowerSetA As ToolStripMenuItem
+    Friend WithEvents mnuTimeFreqSetA As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As ToolStripSeparator
+    Friend WithEvents mnuPowerSetB As ToolStripMenuItem
+    Friend WithEvents mnuTimeFreqSetB As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As ToolStripSeparator
+    Friend WithEvents mnuPowerSetC As ToolStripMenuItem
+    Friend WithEvents mnuTimeFreqSetC As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem13 As ToolStripSeparator
+    Friend WithEvents mnuPowerSetD As ToolStripMenuItem
+    Friend WithEvents mnuTimeFreqSetD As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem19 As ToolStripSeparator
+    Friend WithEvents mnuPowerSetE As ToolStripMenuItem
+    Friend WithEvents mnuTimeFreqSetE As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem20 As ToolStripSeparator
+    Friend WithEvents mnuMixedSetB As ToolStripMenuItem
+    Friend WithEvents mnuMixedSetA As ToolStripMenuItem
+End Class
