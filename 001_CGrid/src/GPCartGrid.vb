@@ -26,6 +26,10 @@ Public Class GPCartGrid
         NONE = 0
         SIDEA = 1
         SIDEB = 2
+        LEFT = SIDEA
+        RIGHT = SIDEB
+        OUTTER_LEFT_SIDE = SIDEA
+        OUTTER_RIGHT_SIDE = SIDEB
     End Enum
 
     Enum IMODE
@@ -83,6 +87,8 @@ Public Class GPCartGrid
         ' The cursor in effect at construction is the one MouseMove restores when the pointer
         ' leaves an active label.
         m_NormalCursor = Cursor
+        m_border.DynamicBordersEnabled = m_DynamicBordersEnabled
+        m_border.DynamicBorders = m_border.Borders
         If (Not m_trace Is Nothing) Then m_trace.MkrNotationColor = m_notationColor
     End Sub
 
@@ -192,6 +198,22 @@ Public Class GPCartGrid
         End Set
     End Property
 
+    Public Property GridDefinitionTmAmp() As Single()
+        Get
+            Return GridDifinition
+        End Get
+        Set(ByVal Value() As Single)
+            GridDifinition = Value
+        End Set
+    End Property
+
+    ' the lower vertical limit of the grid
+    Public ReadOnly Property GridRangeTGVMin() As Single
+        Get
+            Return m_grid.GridBoundary(CInt(Gbl.SIDES.BOTTOM))
+        End Get
+    End Property
+
     ' fucntions to set and get the grid border
     <Description("Sets the minimum border as a fraction of the control's width and height (left, top, right, bottom)."), Category("Layout")> _
     Public Property Borders() As Single()
@@ -264,6 +286,18 @@ Public Class GPCartGrid
         End Get
         Set(ByVal Value As MkrStyles)
             If Not m_trace Is Nothing Then m_trace.MkrStyle(idx) = Value
+        End Set
+    End Property
+
+    Public Property MarkerState(ByVal idx As Integer) As Markers.MkrStates
+        Get
+            If Not m_trace Is Nothing Then
+                Return m_trace.MkrState(idx)
+            End If
+            Return Markers.MkrStates.OFF
+        End Get
+        Set(ByVal Value As Markers.MkrStates)
+            If Not m_trace Is Nothing Then m_trace.MkrState(idx) = Value
         End Set
     End Property
 
@@ -413,6 +447,15 @@ Public Class GPCartGrid
         End Get
         Set(ByVal Value As String)
             m_notation.NotationSuffix(row, col) = Value
+        End Set
+    End Property
+
+    Public Property NotationPrefix(ByVal row As Integer, ByVal col As Integer) As String
+        Get
+            Return (m_notation.NotationPrefix(row, col))
+        End Get
+        Set(ByVal Value As String)
+            m_notation.NotationPrefix(row, col) = Value
         End Set
     End Property
 
@@ -865,7 +908,7 @@ Public Class GPCartGrid
         pts(1).X = gridExtent(2)
         pts(1).Y = gridExtent(3)
         g.Transform = WorldScaling(ClientRectangle, m_grid, m_border)
-        g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, pts)
+        g.Transform.TransformPoints(pts)
         ' Assigning a Single to an Integer field rounds to the nearest integer, with ties
         ' going to even: 12.5 becomes 12 and 13.5 becomes 14.
         rect.X = pts(0).X
@@ -880,10 +923,19 @@ Public Class GPCartGrid
         Return (rect)
     End Function
 
+    Public ReadOnly Property GridDisplayCoordinatesPxl() As System.Drawing.Rectangle
+        Get
+            Return GridDisplayCoordinates()
+        End Get
+    End Property
+
     ' Highlighted rectangle overlays
     Public Sub HighlightedRectangle(ByVal IsVisible As Boolean, ByVal rect As RectangleF)
         ' The current opacity and color are reused, so only visibility and position change.
         HighlightedRectangle(IsVisible, m_highLightOpacity, m_highLightColor, rect)
+    End Sub
+    Public Sub SetHighlightedRectangle(ByVal IsVisible As Boolean, ByVal rect As RectangleF)
+        HighlightedRectangle(IsVisible, rect)
     End Sub
     Public Sub HighlightedRectangle(ByVal IsVisible As Boolean, ByVal Opacity As Integer, _
                                     ByVal color As Color, ByVal rect As RectangleF)
@@ -945,6 +997,9 @@ Public Class GPCartGrid
     End Property
     Public Function HighlightedRect() As RectangleF
         Return (m_highLightRect)
+    End Function
+    Public Function HighlightedRectTmAmp() As RectangleF
+        Return HighlightedRect()
     End Function
 
     ' turn the highlight on and off

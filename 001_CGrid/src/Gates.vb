@@ -16,6 +16,7 @@ Public Class Gates
     Public Const FIRST_GATE As Integer = 0
     Public Const LAST_GATE As Integer = 4
     Public Const NUM_GATES As Integer = 5
+    Public Const MAX_GATES As Integer = NUM_GATES
 
     Public Const DEFAULT_GATE_STYLE As GPCartGrid.GateStyles = GPCartGrid.GateStyles.SOLID_LINE
     Public Const DEFAULT_GATE_SIZE As GATE_NOTATION_SIZE = GATE_NOTATION_SIZE.LARGE
@@ -27,6 +28,11 @@ Public Class Gates
     Public Enum GATE_STATES
         GATE_OFF = 0
         GATE_ON = 1
+        OFF = GATE_OFF
+        GS_OFF = GATE_OFF
+        NOT_A_GATE = GATE_OFF
+        [ON] = GATE_ON
+        NORMAL = GATE_ON
     End Enum
     Public Enum GATE_NOTATION_SIZE
         DYNAMIC = 0
@@ -105,6 +111,19 @@ Public Class Gates
 
         Set(ByVal Value As GATE_NOTATION_SIZE)
             m_notationSize = Value
+        End Set
+    End Property
+    Public Property GateNotationSize(ByVal idx As Integer) As GATE_NOTATION_SIZE
+        Get
+            If ValidGateIndex(idx) Then
+                Return m_gates(idx).GateSize
+            End If
+            Return GATE_NOTATION_SIZE.DYNAMIC
+        End Get
+        Set(ByVal Value As GATE_NOTATION_SIZE)
+            If ValidGateIndex(idx) Then
+                m_gates(idx).GateSize = Value
+            End If
         End Set
     End Property
     ''' <summary>
@@ -441,7 +460,7 @@ Public Class Gates
             ' The gate edges at the grid's y1 bound are converted to device pixels before the
             ' transform is reset. This keeps the text at font size rather than scaled by the grid
             ' matrix.
-            g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, DevBounds)
+            g.Transform.TransformPoints(DevBounds)
             g.ResetTransform()
             nSize = g.MeasureString(m_gateNotStr(idx), fnt)
             ' Moving the left point back by the text width makes the left label end at the low
@@ -459,7 +478,7 @@ Public Class Gates
             DevBounds(0).Y = y1
             DevBounds(1).X = xHi
             DevBounds(1).Y = y1
-            g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, DevBounds)
+            g.Transform.TransformPoints(DevBounds)
             g.ResetTransform()
             nSize = g.MeasureString(NO_NOTATION_TXT, fnt)
             DevBounds(0).X -= nSize.Width
@@ -541,7 +560,7 @@ Public Class Gates
                     ' For each size setting, the active gate's font is 2 points larger than an
                     ' inactive gate's. With GridFontSize 10, VERY_LARGE gives 14 active and 12
                     ' inactive. DYNAMIC matches SMALL, and LARGE matches MEDIUM.
-                    Select Case Me.GateNotationSize
+                    Select Case m_gates(idx).GateSize
                         Case Gates.GATE_NOTATION_SIZE.DYNAMIC
                             fnt = New System.Drawing.Font(Gbl.GridFontName, defSize, style)
                         Case Gates.GATE_NOTATION_SIZE.VERY_SMALL
@@ -557,7 +576,7 @@ Public Class Gates
                         Case Else
                     End Select
                 Else
-                    Select Case Me.GateNotationSize
+                    Select Case m_gates(idx).GateSize
                         Case Gates.GATE_NOTATION_SIZE.DYNAMIC
                             fnt = New System.Drawing.Font(Gbl.GridFontName, defSize - 2, FontStyle.Regular)
                         Case Gates.GATE_NOTATION_SIZE.VERY_SMALL
@@ -594,5 +613,15 @@ Public Class Gates
     End Sub
     Public Sub InactivateGate(ByVal idx As Integer)
         m_gates(idx).GateActv = False
+    End Sub
+    Public Sub New()
+        DEFAULT_GATE_COLORS = New System.Drawing.Color() _
+            {System.Drawing.Color.Yellow, System.Drawing.Color.Cyan, System.Drawing.Color.Magenta, _
+             System.Drawing.Color.Orange, System.Drawing.Color.HotPink}
+        m_gateNotStr = New String() {"A", "B", "C", "D", "E"}
+        m_gates = New STRUC_GATE(LAST_GATE) {}
+        For idx As Integer = FIRST_GATE To LAST_GATE
+            m_gates(idx) = New STRUC_GATE(DEFAULT_GATE_COLORS(idx), 0, 0)
+        Next
     End Sub
 End Class

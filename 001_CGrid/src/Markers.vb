@@ -78,6 +78,10 @@ Public Class Markers
     OFF
     NORMAL
     DELTA
+    NOT_A_MARKER = OFF
+    Location = NORMAL
+    [ON] = NORMAL
+    DLTA = DELTA
   End Enum
 
 #End Region
@@ -510,8 +514,7 @@ Public Class Markers
     ' then converted from world coordinates to device pixels.
     Pts(0).X = (MkrPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = MkrPos(mkrIdx).Y + YUnitsTall * yUnit
-    g.TransformPoints _
-      (Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, Pts)
+    g.Transform.TransformPoints(Pts)
     ' With the transform reset, the text is drawn in device pixels, so the plot transform does not
     ' scale or flip the font. The saved clone restores the transform afterwards.
     g.ResetTransform()
@@ -534,8 +537,7 @@ Public Class Markers
     Dim Pts(0) As PointF
     Pts(0).X = (MkrPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = MkrPos(mkrIdx).Y + YUnitsTall * yUnit
-    g.TransformPoints _
-     (Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, Pts)
+    g.Transform.TransformPoints(Pts)
     g.ResetTransform()
     Pts(0).Y -= g.MeasureString("*", fnt).ToPointF.Y
     g.DrawString("*", fnt, br, Pts(0))
@@ -556,8 +558,7 @@ Public Class Markers
     Dim Pts(0) As PointF
     Pts(0).X = (DeltaAbsPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = DeltaAbsPos(mkrIdx).Y - YUnitsTall * yUnit
-    g.TransformPoints _
-    (Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, Pts)
+    g.Transform.TransformPoints(Pts)
     g.ResetTransform()
     g.DrawString((mkrIdx + 1).ToString, fnt, br, Pts(0))
     g.Transform = tMatrix.Clone
@@ -577,8 +578,7 @@ Public Class Markers
     Dim Pts(0) As PointF
     Pts(0).X = (DeltaAbsPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = DeltaAbsPos(mkrIdx).Y - YUnitsTall * yUnit
-    g.TransformPoints _
-    (Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, Pts)
+    g.Transform.TransformPoints(Pts)
     g.ResetTransform()
     g.DrawString("*", fnt, br, Pts(0))
     g.Transform = tMatrix.Clone
@@ -586,6 +586,103 @@ Public Class Markers
   End Sub
 
 #End Region
+
+#Region " Marker Symbol "
+
+  ''' <summary>
+  ''' Draws one symbol w wide and h tall in world units with its tip on pt and its body on the side
+  ''' that h points to.
+  ''' </summary>
+  Private Sub DrawMkrSymbol _
+    (ByVal g As Graphics, ByVal pt As PointF, ByVal style As GPCartGrid.MkrStyles, _
+     ByVal c As Color, ByVal w As Single, ByVal h As Single)
+    Dim pn As New Pen(c, -1)
+    Dim br As New SolidBrush(c)
+    Dim diamond() As PointF = {pt, New PointF(pt.X + w / 2, pt.Y + h / 2), _
+                               New PointF(pt.X, pt.Y + h), New PointF(pt.X - w / 2, pt.Y + h / 2)}
+    Dim triangle() As PointF = {pt, New PointF(pt.X + w / 2, pt.Y + h), New PointF(pt.X - w / 2, pt.Y + h)}
+    Select Case style
+      Case GPCartGrid.MkrStyles.SOLID_DIAMOND
+        g.FillPolygon(br, diamond)
+      Case GPCartGrid.MkrStyles.OPEN_DIAMOND
+        g.DrawPolygon(pn, diamond)
+      Case GPCartGrid.MkrStyles.SOLID_TRIANGLE
+        g.FillPolygon(br, triangle)
+      Case GPCartGrid.MkrStyles.OPEN_TRIANGLE
+        g.DrawPolygon(pn, triangle)
+      Case GPCartGrid.MkrStyles.TEE
+        g.DrawLine(pn, pt.X, pt.Y, pt.X, pt.Y + h)
+        g.DrawLine(pn, pt.X - w / 2, pt.Y + h, pt.X + w / 2, pt.Y + h)
+      Case GPCartGrid.MkrStyles.BOLD_TEE
+        ' Stem and bar are a quarter of the symbol thick.
+        g.FillRectangle(br, Gbl.FixRectangle(New RectangleF(pt.X - w / 8, pt.Y, w / 4, h)))
+        g.FillRectangle(br, Gbl.FixRectangle(New RectangleF(pt.X - w / 2, pt.Y + h * 3 / 4, w, h / 4)))
+    End Select
+    pn.Dispose()
+    br.Dispose()
+  End Sub
+
+  ''' <summary>
+  ''' Paints marker idx in the current world transform: its symbol above the normal position and,
+  ''' for a delta marker, a second one hanging below the delta position, then the marker number
+  ''' (notation on) or "*" for the active marker (notation off).
+  ''' </summary>
+  Public Sub PaintMkr(ByVal idx As Integer, ByVal tr As Trace, ByVal g As Graphics, ByVal grid As GridDefinition)
+    If Not ValidMkrIndex(idx) OrElse m_mkrs(idx).MkrState = MkrStates.OFF Then Exit Sub
+
+    Dim scale As Single
+    Select Case m_mkrs(idx).MkrSize
+      Case MkrSizes.VERY_SMALL
+        scale = 0.5
+      Case MkrSizes.SMALL
+        scale = 0.75
+      Case MkrSizes.LARGE
+        scale = 1.5
+      Case MkrSizes.VERY_LARGE
+        scale = 2
+      Case Else
+        scale = 1
+    End Select
+    ' A medium marker is DEFAULT_REL_WIDTH of the grid wide and DEFAULT_REL_HEIGHT of it tall. The
+    ' height keeps the sign of the grid's Y range, so a positive yUnit points to the top boundary.
+    m_mediumMkrSize = New SizeF(DEFAULT_REL_WIDTH * grid.GetCartGridWidth(), _
+                                DEFAULT_REL_HEIGHT * grid.GetCartGridHeight())
+    Dim xUnit As Single = m_mediumMkrSize.Width * scale
+    Dim yUnit As Single = m_mediumMkrSize.Height * scale
+
+    DrawMkrSymbol(g, m_mkrs(idx).NormalMkr, m_mkrs(idx).MkrStyle, m_mkrs(idx).Color, xUnit, yUnit)
+    If m_mkrs(idx).MkrState = MkrStates.DELTA Then
+      DrawMkrSymbol(g, m_mkrs(idx).DeltaMkr, m_mkrs(idx).MkrStyle, m_mkrs(idx).Color, xUnit, -yUnit)
+    End If
+
+    Dim fnt As New Font(Gbl.GridFontName, Math.Max(Gbl.GridFontSize, 6.0F))
+    Dim br As New SolidBrush(m_txtColor)
+    If m_mkrNotationOn Then
+      DrawNormalMarkerNotation(idx, g, fnt, br, xUnit, yUnit, 1)
+      If m_mkrs(idx).MkrState = MkrStates.DELTA Then DrawDeltaMarkerNotation(idx, g, fnt, br, xUnit, yUnit, 1)
+    ElseIf m_mkrs(idx).MrkActv Then
+      DrawAsterisk(idx, g, fnt, br, xUnit, yUnit, 1)
+      If m_mkrs(idx).MkrState = MkrStates.DELTA Then DrawDeltaAsterisk(idx, g, fnt, br, xUnit, yUnit, 1)
+    End If
+    fnt.Dispose()
+    br.Dispose()
+  End Sub
+
+#End Region
+
+#End Region
+
+#Region " Constructor "
+
+  Public Sub New()
+    ' One slot for each marker number, off, in its default colour, style and size.
+    m_mkrs = New STRUC_MKR(LAST_MKR) {}
+    For idx As Integer = FIRST_MKR To LAST_MKR
+      m_mkrs(idx).Color = DEFAULT_MARKER_COLORS(idx)
+      m_mkrs(idx).MkrStyle = DEFAULT_MKR_STYLE
+      m_mkrs(idx).MkrSize = DEFAULT_MKR_SIZE
+    Next
+  End Sub
 
 #End Region
 

@@ -45,11 +45,11 @@ Public Class NotationCell
       ' Leaves Width and Height non-negative. RectangleF.Contains returns False for every point
       ' when either dimension is negative.
       If m_RegionRect.Width < 0 Then
-      m_RegionRect.X -= m_RegionRect.Width
+      m_RegionRect.X += m_RegionRect.Width
       m_RegionRect.Width = Abs(m_RegionRect.Width)
     End If
       If m_RegionRect.Height < 0 Then
-      m_RegionRect.Y -= m_RegionRect.Height
+      m_RegionRect.Y += m_RegionRect.Height
       m_RegionRect.Height = Abs(m_RegionRect.Height)
     End If
   End Sub
@@ -435,6 +435,25 @@ Public Class NotationCell
     ' The & operator treats Nothing as an empty string, so an unset prefix or suffix adds nothing.
     Return (m_Prefix & m_Text & m_Suffix)
   End Function
+
+#End Region
+
+#Region " Text Size "
+
+  ' ----------------------------------
+  ' -----  Measure Notation Text -----
+  ' ----------------------------------
+  Public Function TextSize(ByVal g As Graphics, ByVal fnt As Font, ByVal rect As RectangleF) As SizeF
+    ' Prefix, text and suffix are measured together; the origin and fit tests read the result.
+    m_TextSize = g.MeasureString(CompleteText(), fnt)
+    Return m_TextSize
+  End Function
+
+  Friend ReadOnly Property MeasuredSize() As SizeF
+    Get
+      Return m_TextSize
+    End Get
+  End Property
 
 #End Region
 

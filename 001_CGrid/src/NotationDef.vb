@@ -173,12 +173,73 @@ Public Class NotationDef
         For iRow = 0 To NUM_ROWS - 1
             For iCol = 0 To NUM_COLS - 1
                 Dim sz As SizeF = m_Notation(iRow, iCol).TextSize(g, lcl_fnt, m_ClientRect)
+                ' The widest and the tallest text of all regions.
+                ret_sz(0) = lclMax(ret_sz(0), sz.Width)
+                ret_sz(1) = lclMax(ret_sz(1), sz.Height)
             Next iCol
         Next iRow
+        lcl_fnt.Dispose()
 
         Return ret_sz
 
     End Function
+
+    ''' <summary>
+    ''' Lays the regions out for a client rectangle in device pixels. The margins start from
+    ''' bdr.Borders; with dynamic borders on, the top and bottom grow to the tallest visible text of
+    ''' rows 0 and 4 and the sides to the widest visible text of columns 0 and 4, up to MAX_BORDER,
+    ''' and go to bdr.DynamicBorders. Rows and columns 0 and 4 lie in the margins, 1 to 3 split the
+    ''' grid in thirds.
+    ''' </summary>
+    Public Sub SetUpNotation(ByVal g As Graphics, ByVal rect As RectangleF, ByVal bdr As BorderDefinition)
+
+        Dim bdrs() As Single = CType(bdr.Borders.Clone(), Single())
+        Dim xEdge(NUM_COLS), yEdge(NUM_ROWS) As Single
+        Dim i, iRow, iCol As Integer
+
+        ClientRect = rect
+        CalcTextSize(g, Nothing, m_ClientRect)
+
+        If bdr.DynamicBordersEnabled Then
+            For i = 0 To NUM_COLS - 1
+                If m_Notation(TOP_ROW, i).Visible Then _
+                    bdrs(Gbl.SIDES.TOP) = lclMax(bdrs(Gbl.SIDES.TOP), m_Notation(TOP_ROW, i).MeasuredSize.Height / rect.Height)
+                If m_Notation(BOT_ROW, i).Visible Then _
+                    bdrs(Gbl.SIDES.BOTTOM) = lclMax(bdrs(Gbl.SIDES.BOTTOM), m_Notation(BOT_ROW, i).MeasuredSize.Height / rect.Height)
+            Next i
+            For i = 0 To NUM_ROWS - 1
+                If m_Notation(i, LEFT_COL).Visible Then _
+                    bdrs(Gbl.SIDES.LEFT) = lclMax(bdrs(Gbl.SIDES.LEFT), m_Notation(i, LEFT_COL).MeasuredSize.Width / rect.Width)
+                If m_Notation(i, RIGHT_COL).Visible Then _
+                    bdrs(Gbl.SIDES.RIGHT) = lclMax(bdrs(Gbl.SIDES.RIGHT), m_Notation(i, RIGHT_COL).MeasuredSize.Width / rect.Width)
+            Next i
+            For i = 0 To 3
+                bdrs(i) = lclMin(bdrs(i), BorderDefinition.MAX_BORDER)
+            Next i
+        End If
+        bdr.DynamicBorders = bdrs
+        bdrs = bdr.DynamicBorders
+
+        ' Edges: the left margin, the grid in thirds, the right margin; top to bottom likewise.
+        xEdge(0) = rect.Left
+        xEdge(1) = rect.Left + rect.Width * bdrs(Gbl.SIDES.LEFT)
+        xEdge(4) = rect.Right - rect.Width * bdrs(Gbl.SIDES.RIGHT)
+        xEdge(2) = xEdge(1) + (xEdge(4) - xEdge(1)) / 3
+        xEdge(3) = xEdge(1) + (xEdge(4) - xEdge(1)) * 2 / 3
+        xEdge(5) = rect.Right
+        yEdge(0) = rect.Top
+        yEdge(1) = rect.Top + rect.Height * bdrs(Gbl.SIDES.TOP)
+        yEdge(4) = rect.Bottom - rect.Height * bdrs(Gbl.SIDES.BOTTOM)
+        yEdge(2) = yEdge(1) + (yEdge(4) - yEdge(1)) / 3
+        yEdge(3) = yEdge(1) + (yEdge(4) - yEdge(1)) * 2 / 3
+        yEdge(5) = rect.Bottom
+        For iRow = 0 To NUM_ROWS - 1
+            For iCol = 0 To NUM_COLS - 1
+                m_Notation(iRow, iCol).RegionRect = RectangleF.FromLTRB(xEdge(iCol), yEdge(iRow), xEdge(iCol + 1), yEdge(iRow + 1))
+            Next iCol
+        Next iRow
+
+    End Sub
 
     Public Function ActiveRegionCnt() As Integer
 

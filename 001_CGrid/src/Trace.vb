@@ -120,6 +120,22 @@ Public Class Trace
    End Property
 
    ''' <summary>
+   ''' Set/get the specified marker's style
+   ''' </summary>
+   ''' <param name="idx">Actual index constant or index from an enumeration.</param>
+   ''' <value>The requested style.</value>
+   ''' <returns>The current marker's style.</returns>
+   ''' <remarks></remarks>
+   Public Property MkrStyle(ByVal idx As Integer) As GPCartGrid.MkrStyles
+      Get
+         MkrStyle = m_mkrs.MkrStyle(idx)
+      End Get
+      Set(ByVal Value As GPCartGrid.MkrStyles)
+         m_mkrs.MkrStyle(idx) = Value
+      End Set
+   End Property
+
+   ''' <summary>
    ''' Set/get the specified marker's color
    ''' </summary>
    ''' <param name="idx">Actual index constant or index from an enumeration.</param>
@@ -342,13 +358,13 @@ Public Class Trace
    End Function
 
    ''' <summary>
-   ''' Returns peaks in index order. The first branch needs at least two peaks. One peak or none
-   ''' both fall to the else branch, which returns only the highest point of the whole trace.
+   ''' Returns peaks in index order. With no peak found, the else branch returns only the highest
+   ''' point of the whole trace.
    ''' </summary>
    Public Function GetPeaksTime() As PointF()
       Dim i As Long
       Dim peaksIdx As Long() = IndexOfPeaks()
-      If UBound(peaksIdx) > 0 Then
+      If UBound(peaksIdx) >= 0 Then
          Dim peaks As PointF() = New PointF(UBound(peaksIdx)) {}
          For i = LBound(peaks) To UBound(peaks)
             peaks(i) = m_trace(peaksIdx(i))
@@ -367,7 +383,7 @@ Public Class Trace
       Dim i As Long
       Dim peaksIdx As Long() = IndexOfPeaksThreshold(threshold)
 
-      If UBound(peaksIdx) > 0 Then
+      If UBound(peaksIdx) >= 0 Then
          Dim peaks As PointF() = New PointF(UBound(peaksIdx)) {}
          For i = LBound(peaks) To UBound(peaks)
             ' Points are read from m_trace, so each Y is the real value, not the floored one.
@@ -385,7 +401,7 @@ Public Class Trace
       Dim i As Long
       Dim peaksIdx As Long() = IndexOfPeaksThreshold(threshold)
 
-      If UBound(peaksIdx) > 0 Then
+      If UBound(peaksIdx) >= 0 Then
          Dim peaks As PointF() = New PointF(UBound(peaksIdx)) {}
          For i = LBound(peaks) To UBound(peaks)
             peaks(i) = m_trace(peaksIdx(i))
@@ -404,7 +420,7 @@ Public Class Trace
    Public Function GetPeaks() As PointF()
       Dim i As Long
       Dim peaksIdx As Long() = IndexOfPeaks()
-      If UBound(peaksIdx) > 0 Then
+      If UBound(peaksIdx) >= 0 Then
          Dim peaks As PointF() = New PointF(UBound(peaksIdx)) {}
          For i = LBound(peaks) To UBound(peaks)
             peaks(i) = m_trace(peaksIdx(i))
@@ -424,7 +440,7 @@ Public Class Trace
    Public Function GetAscendingPeaks() As PointF()
       Dim i As Long
       Dim peaksIdx As Long() = IndexOfPeaks()
-      If UBound(peaksIdx) > 0 Then
+      If UBound(peaksIdx) >= 0 Then
          Dim peaks As PointF() = New PointF(UBound(peaksIdx)) {}
          For i = LBound(peaks) To UBound(peaks)
             peaks(i) = m_trace(peaksIdx(i))
@@ -442,7 +458,7 @@ Public Class Trace
       Dim i As Long
       Dim peaksIdx As Long() = IndexOfPeaksThreshold(threshold)
 
-      If UBound(peaksIdx) > 0 Then
+      If UBound(peaksIdx) >= 0 Then
          Dim peaks As PointF() = New PointF(UBound(peaksIdx)) {}
          For i = LBound(peaks) To UBound(peaks)
             peaks(i) = m_trace(peaksIdx(i))
@@ -600,10 +616,10 @@ Public Class Trace
    ''' <remarks></remarks>
    Public Property GateNotationSize(ByVal idx As Integer) As Gates.GATE_NOTATION_SIZE
       Get
-         GateNotationSize = m_gates.GateNotationSize
+         GateNotationSize = m_gates.GateNotationSize(idx)
       End Get
       Set(ByVal Value As Gates.GATE_NOTATION_SIZE)
-         m_gates.GateNotationSize = Value
+         m_gates.GateNotationSize(idx) = Value
       End Set
    End Property
 
@@ -670,6 +686,15 @@ Public Class Trace
    '''   myTrace.GAT(LEFT).X = newLoc
    '''   ctlGrid.Grid.activeGate = LEFT
    ''' </remarks>
+   Public Property GateActiveSide(ByVal idx As Integer) As GPCartGrid.GateSide
+      Get
+         GateActiveSide = m_gates.ActiveSide(idx)
+      End Get
+      Set(ByVal Value As GPCartGrid.GateSide)
+         m_gates.ActiveSide(idx) = Value
+      End Set
+   End Property
+
    Public Property ActiveSidePos(ByVal idx As Integer) As Single
       Get
          ActiveSidePos = m_gates.ActiveSidePos(idx)
