@@ -23,7 +23,6 @@ Partial Public Class frmMain
     Private vertPrtSize As Int32 = 4
     Private horzPrtSize As Int32 = 9
 
-    Private Const DEFAULT_THRESHOLD As Double = -65
     Private PULSE_RF_CRIT As Double = 3.0
     Private AUTO_MEAS_THRESHOLD As Double = -75
     Private AUTO_MEAS_THRESHOLD_LB680A As Double = -40
@@ -123,8 +122,6 @@ Partial Public Class frmMain
     ''' </summary>
     Dim pts(traceLength) As PointF
 
-    Private Property rbrPan As New CRubberBoundingRect
-    Private Property rbrMeas As New CRubberBoundingRect
 
     Dim subTraceStart As Int32 = 0
     ''' <summary>
@@ -168,7 +165,7 @@ Partial Public Class frmMain
     Private m_delayValue As Int64 = 0
 
     'Save multiple copies of state registers to aid in recall
-    Private SRState(CURR_STATE_REGISTER - 1) As SR_State
+    Private SRState(CURR_STATE_REGISTER) As SR_State
     Private RECALL_IN_PROGRESS As Boolean = False
     Private REG_INDEX As Int32 = -1
     Private MEAS_SINCE_RECALL As Int32 = 0

@@ -475,7 +475,7 @@ Partial Public Class frmMain
                     End If
 
                     ' Sort out the problems associated with changing the active marker
-                    If m_idxActiveMarker <> idx Then
+                    If m_idxActiveMarker - 1 = idx Then
                         ' Set the currently displayed value to the active marker
                         If gridMeasure.MarkerState(m_idxActiveMarker - 1) = Markers.MkrStates.NORMAL Then
                             gridMeasure.NotationText(0, 1) = tvResults.Nodes(1).Nodes(idx).Nodes(0).Text

@@ -21,7 +21,8 @@ Partial Public Class frmMain
     ''' Zooms to a span given as a percent of the whole trace in the item's Tag, centred on the
     ''' current view.
     ''' </summary>
-    Private Sub mnuSpan1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpan1.Click, mnuSpan2.Click, mnuSpan5.Click, mnuSpan10.Click, mnuSpan15.Click, mnuSpan20.Click, mnuSpan25.Click, mnuSpan30.Click
+    Private Sub mnuSpan1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpan1.Click, mnuSpan2.Click, mnuSpan5.Click, mnuSpan10.Click, mnuSpan15.Click, mnuSpan20.Click, mnuSpan25.Click, mnuSpan30.Click, _
+            ToolStripMenuItem29.Click, ToolStripMenuItem30.Click, ToolStripMenuItem31.Click, ToolStripMenuItem32.Click, ToolStripMenuItem33.Click, ToolStripMenuItem34.Click, ToolStripMenuItem35.Click, ToolStripMenuItem36.Click
 
         Dim smt As Long
         Dim rect As New RectangleF
@@ -30,7 +31,7 @@ Partial Public Class frmMain
         ' nearest, ties to even.
         smt = subTraceStart + ((subTraceStop - subTraceStart) / 2)
 
-        Dim dwnSpanPct As Double = CType(DirectCast(sender, DevComponents.DotNetBar.ButtonItem).Tag, Double) / 100
+        Dim dwnSpanPct As Double = CType(sender.Tag, Double) / 100
         ' Width of the new view in samples. Example: 1000 points and a Tag of 10 give dwnSpanPct
         ' 0.1 and newSpan 100.
         Dim newSpan As Long = CType((UBound(pts) + 1) * dwnSpanPct, Long)
@@ -63,6 +64,8 @@ Partial Public Class frmMain
             subTraceStop = subTraceStop - subTraceStart
             subTraceStart = 0
         End If
+        ' One that would end past the last sample is shifted left in the same way.
+        ClampSubTrace()
 
         w = gridPanorama.GridDisplayCoordinatesPxl.Size.Width * dwnSpanPct
         ' The highlight's left edge sits at the same fraction of the panorama width as
@@ -138,11 +141,11 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub btnZoomIn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnZoomIn.Click
+    Private Sub btnZoomIn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnZoomIn.Click, tsBtnZoomIn.Click
         Zoom(ZOOM_DIR.ZOOM_IN)
     End Sub
 
-    Private Sub btnZoomOut_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnZoomOut.Click
+    Private Sub btnZoomOut_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnZoomOut.Click, ToolStripButton9.Click
         Zoom(ZOOM_DIR.ZOOM_OUT)
     End Sub
 
@@ -476,7 +479,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub mnuNxtPkLower_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNxtPkLower.Click
+    Private Sub mnuNxtPkLower_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNxtPkLower.Click, tsmiMkrNxtLowest.Click
         If (m_idxActiveMarker = -1) Then
             Exit Sub
         End If
@@ -530,7 +533,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Centres the view on the active marker without changing the view's width.
     ''' </summary>
-    Private Sub mnuMkr2Cntr_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkr2Cntr.Click
+    Private Sub mnuMkr2Cntr_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkr2Cntr.Click, tsmiMrkrCntr.Click
 
         If (m_idxActiveMarker = -1) Then
             Exit Sub
@@ -588,7 +591,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub mnuMkrNearestPkLeft_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkrNearestPkLeft.Click
+    Private Sub mnuMkrNearestPkLeft_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkrNearestPkLeft.Click, tsmiMkrNxtLeft.Click
         If (m_idxActiveMarker = -1) Then
             Exit Sub
         End If
@@ -640,7 +643,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub mnuMkrNearestPkRight_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkrNearestPkRight.Click
+    Private Sub mnuMkrNearestPkRight_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkrNearestPkRight.Click, tsmiMkrNxtRight.Click
         If (m_idxActiveMarker = -1) Then
             Exit Sub
         End If
@@ -726,7 +729,7 @@ Partial Public Class frmMain
         gridPanorama.NotationVisibility(4, 2) = (gridPanorama.HorizontalDivisions > 1)
         ' Time per division. Example: 0 to 50 usec across 10 divisions gives 5 usec/Div, rounded
         ' to 3 places.
-        gridPanorama.NotationText(4, 2) = (System.Math.Round(((CType(gridPanorama.GridDefinitionTmAmp(2) - gridPanorama.GridDefinitionTmAmp(0), Double) / (gridPanorama.HorizontalDivisions) * 1.0F), 3))).ToString()
+        gridPanorama.NotationText(4, 2) = (System.Math.Round((CType(gridPanorama.GridDefinitionTmAmp(2) - gridPanorama.GridDefinitionTmAmp(0), Double) / (gridPanorama.HorizontalDivisions) * 1.0F), 3)).ToString()
         gridPanorama.NotationSuffix(4, 2) = " usec/Div"
 
         gridMeasure.NotationVisibility(2, 4) = (gridMeasure.HorizontalDivisions > 1)
@@ -737,7 +740,7 @@ Partial Public Class frmMain
         gridMeasure.NotationText(4, 3) = (System.Math.Round(CType(gridMeasure.GridDefinitionTmAmp(2) * 1.0F, Double), 3)).ToString()
         gridMeasure.NotationSuffix(4, 3) = " usec"
         gridMeasure.NotationVisibility(4, 2) = (gridMeasure.HorizontalDivisions > 1)
-        gridMeasure.NotationText(4, 2) = (System.Math.Round(((CType(gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0), Double) / (gridMeasure.HorizontalDivisions) * 1.0F), 3))).ToString()
+        gridMeasure.NotationText(4, 2) = (System.Math.Round((CType(gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0), Double) / (gridMeasure.HorizontalDivisions) * 1.0F), 3)).ToString()
         gridMeasure.NotationSuffix(4, 2) = " usec/Div"
 
         ' When contSweep is set, only this flag is set, and no subtrace is built or painted here.

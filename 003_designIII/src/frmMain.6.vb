@@ -240,7 +240,7 @@ Partial Public Class frmMain
         dlgAbt.ShowDialog()
     End Sub
 
-    Private Sub mnuQSG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQSG.Click
+    Private Sub mnuQSG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQSG.Click, QuickStartGuideToolStripMenuItem.Click
         ' GetDirectoryName returns the folder without a trailing separator, so the file name
         ' constant must begin with one.
         System.Diagnostics.Process.Start(Path.GetDirectoryName(Application.ExecutablePath) & _
@@ -330,7 +330,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub tsBtnHideMenus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-                                       Handles tsBtnHideMenus.Click
+                                       Handles tsBtnHideMenus.Click, tsbtnMenusOnOff.Click
         ' The button caption shows the action the next click will take.
         msMain.Visible = Not (msMain.Visible())
 

@@ -5,11 +5,6 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Shown in dBm on the threshold button.
-    ''' </summary>
-    Const DEFAULT_THRESHOLD As Double = -65
-
-    ''' <summary>
     ''' Shared handler for every measurement choice. Each item's Tag must be an integer index into
     ''' newMnuIdxs, from 0 to 18, or CInt or the array lookup throws.
     ''' </summary>
@@ -124,13 +119,13 @@ Partial Public Class frmMain
         ' Disposed explicitly because the dialog was shown modally.
         newThresholdInstance.Dispose()
     End Sub
-    Private Sub tsbtnThreshold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnThreshold.Click
+    Private Sub tsbtnThreshold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnThreshold.Click, mnuThreshold.Click
         SetThreshold()
     End Sub
     ''' <summary>
     ''' Blinks the identify light of the sensor at Addr.
     ''' </summary>
-    Private Sub tsbtnID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnID.Click
+    Private Sub tsbtnID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnID.Click, mnuID.Click
         LB_BlinkLED_Addr(Addr)
 
     End Sub
@@ -529,49 +524,49 @@ Partial Public Class frmMain
         RefreshGrids()
     End Sub
 
-    Private Sub tsmiBlueGreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiBlueGreen.Click
+    Private Sub tsmiBlueGreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiBlueGreen.Click, tsmiBlueGreenTheme.Click
         Call SetBlueGreenTheme()
     End Sub
-    Private Sub tsmiGreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGreen.Click
+    Private Sub tsmiGreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGreen.Click, tsmiGreenTheme.Click
         Call SetGreenTheme()
     End Sub
-    Private Sub tsmiMagenta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiMagenta.Click
+    Private Sub tsmiMagenta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiMagenta.Click, tsmiMaroonTheme.Click
         Call SetMaroonTheme()
     End Sub
-    Private Sub tsmiYellow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiYellow.Click
+    Private Sub tsmiYellow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiYellow.Click, tsmiYellowTheme.Click
         Call SetYellowTheme()
     End Sub
-    Private Sub tsmiBW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiBW.Click
+    Private Sub tsmiBW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiBW.Click, tsmiBlackWhite.Click
         Call SetBlackWhiteTheme()
     End Sub
-    Private Sub tsmiGrayTheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGrayTheme.Click
+    Private Sub tsmiGrayTheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGrayTheme.Click, tsmiGray.Click
         Call SetGrayTheme()
     End Sub
-    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
+    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click, mnuMkrsDefine.Click
         Call DefineMkrs()
     End Sub
-    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click
+    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click, mnuDefineGates.Click
         Call DefineGates()
     End Sub
-    Private Sub ToolStripButton1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
+    Private Sub ToolStripButton1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click, mnuGridFont.Click
         Call SetDisplayFont()
     End Sub
-    Private Sub DisplayBackColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisplayBackColorToolStripMenuItem.Click
+    Private Sub DisplayBackColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisplayBackColorToolStripMenuItem.Click, mnuBackcolor.Click
         Call SetTraceBackColor()
     End Sub
-    Private Sub TraceColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TraceColorToolStripMenuItem.Click
+    Private Sub TraceColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TraceColorToolStripMenuItem.Click, mnuTraceColor.Click
         Call SetTraceColor()
     End Sub
-    Private Sub tsmiGridColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGridColor.Click
+    Private Sub tsmiGridColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGridColor.Click, mnuGridColor.Click
         Call SetGridColor()
     End Sub
-    Private Sub TextNotationToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextNotationToolStripMenuItem.Click
+    Private Sub TextNotationToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextNotationToolStripMenuItem.Click, mnuNotationColor.Click
         Call SetNotationColor()
     End Sub
-    Private Sub HighlightColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HighlightColorToolStripMenuItem.Click
+    Private Sub HighlightColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HighlightColorToolStripMenuItem.Click, tmsiHighlightColor.Click
         Call SetHighlightColor()
     End Sub
-    Private Sub HighlightOpacityToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HighlightOpacityToolStripMenuItem.Click
+    Private Sub HighlightOpacityToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HighlightOpacityToolStripMenuItem.Click, tmsiHighlightOpacity.Click
         Call SetHighlightOpacity()
     End Sub
     Private Sub tsBtnGridOnOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsBtnGridOnOff.Click
@@ -588,7 +583,7 @@ Partial Public Class frmMain
     Private Sub DotNetBarManager1_DockTabClosing(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.DockTabClosingEventArgs) Handles DotNetBarManager1.DockTabClosing
         e.RemoveDockTab = False
     End Sub
-    Private Sub ToolStripButton6_Click_1(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton6_Click_1(sender As Object, e As EventArgs) Handles ToolStripButton14.Click
         ' Layout stays suspended while bars and document items are made visible. The Finally block
         ' resumes layout even if a step throws.
         DotNetBarManager1.SuspendLayout = True

@@ -32,15 +32,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Const SRCCOPY As Int32 = &HCC0020
 
-    Private Declare Function BitBlt Lib "gdi32" (ByVal hDestDC As Integer, ByVal x As Integer, ByVal y As Integer, _
-                    ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hSrcDC As Integer, _
-                    ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal dwRop As Integer) As Integer
-    Private Declare Function GetDC Lib "user32" (ByVal hwnd As Integer) As Integer
-    Private Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Integer, ByVal hdc As Integer) As Integer
 
     'Module Scope Constants---------------------------------------------------------
-    Private Const DEFAULT_FREQ As Double = 1.0E+09#
-    Private Const DEFAULT_THRESHOLD As Double = -65#
 
 #End Region
 
@@ -69,7 +62,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub rbCDF_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
                                 Handles rbCCDF.CheckedChanged, rbCDF.CheckedChanged, _
-                                        rbPDF.CheckedChanged
+                                        rbPDF.CheckedChanged, cboMinPower.SelectedIndexChanged, cboMaxPower.SelectedIndexChanged
         Dim scaleFactor As Single = 0.0
         Dim resFctr As Single = 0.5
         Dim strngLim As Single
@@ -375,11 +368,11 @@ Partial Public Class frmMain
 
 #Region "INSTRUMENT PRESET"
     ''' <summary>
-    ''' Uses the same lock order as StartupPreset. Defaults are written into SRState(10) before
-    ''' CURR_STATE_REGISTER is read at the end.
+    ''' Uses the same lock order as StartupPreset. Defaults are written into SRState(CURR_STATE_REGISTER)
+    ''' before that register is read at the end.
     ''' </summary>
     Private Sub tsiInstReset_Click(ByVal sender As System.Object, _
-         ByVal e As System.EventArgs) Handles tsiInstReset.Click
+         ByVal e As System.EventArgs) Handles tsiInstReset.Click, mnuPreset.Click
         tmrMeas.Enabled = False
         tmrSingleSweep.Enabled = False
 
@@ -391,10 +384,10 @@ Partial Public Class frmMain
 
         btnAllMarkersOff.PerformClick()
         btnAllGatesOff.PerformClick()
-        With SRState(10)
+        With SRState(CURR_STATE_REGISTER)
 
             .Averages = 1
-            .AvgMode = AVG_MODE.EXP
+            .AvgMode = AVG_MODE.AUTO_RESET
             .DlyState = DLY_STATE.OFF
             .DlyVal = 0
             ' The Filter/Poles pair depends on blnFitlersOn: 1/0 without filters, 9/2 with them.
@@ -663,13 +656,13 @@ Partial Public Class frmMain
         mnuAbout.PerformClick()
     End Sub
 
-    Private Sub ToolStripButton12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton12.Click
+    Private Sub ToolStripButton12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton12.Click, mnuExit.Click
         Me.Close()
 
     End Sub
 
 
-    Private Sub ToolStripButton13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton13.Click
+    Private Sub ToolStripButton13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton13.Click, mnuSetAddress.Click
         'Make an object of  the change address dialog
         Dim dlg As New dlgSetAddress
         Dim newAddr As Integer

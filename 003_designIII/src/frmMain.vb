@@ -205,7 +205,7 @@ Partial Public Class frmMain
     ''' Both fields are WithEvents. Assigning a new instance moves the Handles clauses from the old
     ''' object to the new one, and assigning Nothing detaches them.
     ''' </summary>
-    Friend WithEvents rbrPan As CRubberBoundingRect, rbrMeas As CRubberBoundingRect
+    Friend WithEvents rbrPan As New CRubberBoundingRect, rbrMeas As New CRubberBoundingRect
 
     ''' <summary>
     ''' Handlers for CMeas events run on whichever thread raises the event. A handler that updates
