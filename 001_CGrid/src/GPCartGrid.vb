@@ -873,6 +873,7 @@ Public Class GPCartGrid
             ' From here on, drawing is in world units: the grid, the trace and the highlight
             ' all share this mapping.
             g.Transform = WorldScaling(ClientRectangle, m_grid, m_border)
+            MakeHairline(p, g)
             m_grid.DrawGrid(g, p)
 
             If Not m_trace Is Nothing Then

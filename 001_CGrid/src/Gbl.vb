@@ -52,6 +52,15 @@ Module Gbl
         Return rctOut
     End Function
 
+    ' The pens of width -1 are meant one device pixel wide whatever the world scaling; a pen
+    ' transform that undoes the scaling keeps them so where the graphics library widens them.
+    Public Sub MakeHairline(ByVal p As System.Drawing.Pen, ByVal g As System.Drawing.Graphics)
+        Dim el() As Single = g.Transform.Elements
+        p.Width = 1
+        p.ResetTransform()
+        If el(0) <> 0 And el(3) <> 0 Then p.ScaleTransform(1 / Math.Abs(el(0)), 1 / Math.Abs(el(3)))
+    End Sub
+
     ' function transforms the grid from world coordinates to device coordinates ie. maps the grid
     ' coordinates to the form/user coordinates so that the grid is centered on the form and
     ' includes a border which scales with the form

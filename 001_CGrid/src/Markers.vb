@@ -597,6 +597,7 @@ Public Class Markers
     (ByVal g As Graphics, ByVal pt As PointF, ByVal style As GPCartGrid.MkrStyles, _
      ByVal c As Color, ByVal w As Single, ByVal h As Single)
     Dim pn As New Pen(c, -1)
+    MakeHairline(pn, g)
     Dim br As New SolidBrush(c)
     Dim diamond() As PointF = {pt, New PointF(pt.X + w / 2, pt.Y + h / 2), _
                                New PointF(pt.X, pt.Y + h), New PointF(pt.X - w / 2, pt.Y + h / 2)}

@@ -817,6 +817,7 @@ Public Class Trace
 
    Public Sub Paint(ByVal g As Graphics, ByVal grid As GridDefinition)
       Dim p As New Drawing.Pen(m_traceColor, -1)
+      MakeHairline(p, g)
       If (Length() > 0) Then
          Try
             If m_trace Is Nothing Then Exit Sub
