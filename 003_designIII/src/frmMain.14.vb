@@ -216,12 +216,13 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' One tick of tmrMeas, run at once, arms one acquisition; tmrSingleSweep shows the trace in
-    ''' its next three updates, which a tick of tmrMeas a timer interval later could miss.
+    ''' One tick of tmrMeas, run at once, arms one acquisition. tmrSingleSweep shows the trace in
+    ''' its next three updates; restarted here, it leaves the acquisition a timer interval first.
     ''' </summary>
     Private Sub btnSngSweep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSngSweep.Click
         makeOneSweep = True
         SingleSweepUpdates = 0
+        tmrSingleSweep.Enabled = False
         tmrMeas_Tick(tmrMeas, EventArgs.Empty)
         tmrSingleSweep.Enabled = Not contSweep
     End Sub

@@ -83,9 +83,11 @@ Partial Public Class frmMain
         Else
             offered = gridMeasure.MkrPos(idx - 1).X
         End If
-        If sender Is mnuCtxSetMkrPosition AndAlso cntxMnuMarkers.SourceControl Is gridMeasure Then
+        ' lastLoc is the point right-clicked on the measure grid, which opens the context menu there.
+        If sender Is mnuCtxSetMkrPosition AndAlso Not lastLoc.IsEmpty Then
             offered = gridMeasure.Device2WorldCoordinates(New PointF(lastLoc.X, lastLoc.Y)).X
         End If
+        lastLoc = Point.Empty
 
         text = InputBox("Marker " & idx & " position (usec, " & lo & " to " & hi & "):", Me.Text, offered.ToString)
         If text.Length = 0 Then Exit Sub
@@ -159,8 +161,8 @@ Partial Public Class frmMain
         Dim x As Integer = Math.Min(Math.Max(e.X, gridRect.Left), gridRect.Right)
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            lastLoc = e.Location
             If mode = PTR_MODE.MARKERS Then
+                lastLoc = e.Location
                 Dim st As CGrid.Markers.MkrStates = gridMeasure.MarkerState(m_idxActiveMarker - 1)
                 tsmiMrkrOff.Checked = (st = CGrid.Markers.MkrStates.OFF)
                 tsmiMrkrNormal.Checked = (st = CGrid.Markers.MkrStates.NORMAL)

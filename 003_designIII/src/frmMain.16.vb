@@ -121,13 +121,15 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' On-off ratio of the first complete cycle of pts in dB: the mean power (linear) from its
-    ''' rising to its falling edge over that from the falling edge to the next rising edge. The
-    ''' edges are where the trace crosses PULSE_RF_CRIT dB below its highest point, as for the
-    ''' other pulse measurements. NaN when the trace holds no complete cycle.
+    ''' rising to its falling edge over that of the middle half of the time from the falling edge
+    ''' to the next rising edge, where neither edge adds to the off power. The edges are where the
+    ''' trace crosses PULSE_RF_CRIT dB below its highest point, as for the other pulse
+    ''' measurements. NaN when the trace holds no complete cycle.
     ''' </summary>
     Private Function OnOffRatio() As Double
         Dim lvl As Double = Double.NegativeInfinity
         Dim edges As New List(Of Integer)
+        Dim q As Integer
 
         For i As Integer = 0 To UBound(pts)
             If pts(i).Y > lvl Then lvl = pts(i).Y
@@ -139,7 +141,8 @@ Partial Public Class frmMain
             If (pts(i).Y >= lvl) <> (pts(i - 1).Y >= lvl) And (edges.Count > 0 Or pts(i).Y >= lvl) Then
                 edges.Add(i)
                 If edges.Count = 3 Then
-                    Return 10.0# * Math.Log10(MeanMw(edges(0), edges(1) - 1) / MeanMw(edges(1), edges(2) - 1))
+                    q = (edges(2) - edges(1)) \ 4
+                    Return 10.0# * Math.Log10(MeanMw(edges(0), edges(1) - 1) / MeanMw(edges(1) + q, edges(2) - 1 - q))
                 End If
             End If
         Next

@@ -136,6 +136,16 @@ Partial Public Class frmMain
         lblCDFRunCount.Text = lblCDFRunCount.Tag.ToString & CDF_CCDF_PDF_Cntr.ToString
     End Sub
 
+    ''' <summary>
+    ''' A new power limit redraws the curve as a new CDF/CCDF/PDF choice does. InitializeComponent
+    ''' already selects the limits while the CDF panel is still being made, so that waits for Load.
+    ''' </summary>
+    Private Sub cboMinPower_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMinPower.SelectedIndexChanged, cboMaxPower.SelectedIndexChanged
+        If Me.Created Then
+            rbCDF_CheckedChanged(sender, e)
+        End If
+    End Sub
+
     Private Sub btnCancelCDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelCDF.Click
         CDF_CCDF_PDF_Cntr = 0
         lblCDFRunCount.Text = lblCDFRunCount.Tag.ToString & CDF_CCDF_PDF_Cntr.ToString

@@ -62,7 +62,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub rbCDF_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
                                 Handles rbCCDF.CheckedChanged, rbCDF.CheckedChanged, _
-                                        rbPDF.CheckedChanged, cboMinPower.SelectedIndexChanged, cboMaxPower.SelectedIndexChanged
+                                        rbPDF.CheckedChanged
         Dim scaleFactor As Single = 0.0
         Dim resFctr As Single = 0.5
         Dim strngLim As Single
@@ -210,9 +210,7 @@ Partial Public Class frmMain
         bmRect = New Rectangle(pdSource.X, pdSource.Y, _
        CdfDisplay1.Size.Width, CdfDisplay1.Size.Height)
 
-        ' Sized by Right and Bottom in screen coordinates, so the bitmap is larger than the
-        ' captured area. Only its top-left Width × Height region is filled.
-        printBMP = New Bitmap(bmRect.Right, bmRect.Bottom)
+        printBMP = New Bitmap(bmRect.Width, bmRect.Height)
 
         Dim g As Graphics = Graphics.FromImage(printBMP)
         Dim dstContext As IntPtr
@@ -224,6 +222,8 @@ Partial Public Class frmMain
         BitBlt(dstContext.ToInt32, 0, 0, bmRect.Width, bmRect.Height, srcContext, pdSource.X, pdSource.Y, SRCCOPY)
         g.ReleaseHdc(dstContext)
         ReleaseDC(0, srcContext)
+        ' A screen copy leaves every pixel opaque; where nothing was copied the display draws itself.
+        If printBMP.GetPixel(0, 0).A = 0 Then CdfDisplay1.DrawToBitmap(printBMP, New Rectangle(0, 0, bmRect.Width, bmRect.Height))
 
         PD = New System.Drawing.Printing.PrintDocument
 

@@ -1173,6 +1173,7 @@ Partial Public Class frmMain
         Me.measA.Name = "measA"
         Me.measA.ReadOnly = True
         Me.measA.Size = New System.Drawing.Size(110, 25)
+        Me.measA.TextBox.MinimumSize = New System.Drawing.Size(110, 0)
         Me.measA.Tag = 15
         Me.ToolStripSeparator59.Name = "ToolStripSeparator59"
         Me.mnuGateB.Name = "mnuGateB"
@@ -1181,6 +1182,7 @@ Partial Public Class frmMain
         Me.measB.Name = "measB"
         Me.measB.ReadOnly = True
         Me.measB.Size = New System.Drawing.Size(110, 25)
+        Me.measB.TextBox.MinimumSize = New System.Drawing.Size(110, 0)
         Me.measB.Tag = 15
         Me.ToolStripSeparator14.Name = "ToolStripSeparator14"
         Me.mnuGateC.Name = "mnuGateC"
@@ -1189,6 +1191,7 @@ Partial Public Class frmMain
         Me.measC.Name = "measC"
         Me.measC.ReadOnly = True
         Me.measC.Size = New System.Drawing.Size(110, 25)
+        Me.measC.TextBox.MinimumSize = New System.Drawing.Size(110, 0)
         Me.measC.Tag = 15
         Me.ToolStripSeparator31.Name = "ToolStripSeparator31"
         Me.mnuGateD.Name = "mnuGateD"
@@ -1197,6 +1200,7 @@ Partial Public Class frmMain
         Me.measD.Name = "measD"
         Me.measD.ReadOnly = True
         Me.measD.Size = New System.Drawing.Size(110, 25)
+        Me.measD.TextBox.MinimumSize = New System.Drawing.Size(110, 0)
         Me.measD.Tag = 15
         Me.ToolStripSeparator50.Name = "ToolStripSeparator50"
         Me.mnuGateE.Name = "mnuGateE"
@@ -1205,6 +1209,7 @@ Partial Public Class frmMain
         Me.measE.Name = "measE"
         Me.measE.ReadOnly = True
         Me.measE.Size = New System.Drawing.Size(110, 25)
+        Me.measE.TextBox.MinimumSize = New System.Drawing.Size(110, 0)
         Me.measE.Tag = 15
         Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
         Me.btnAllGatesOff.Name = "btnAllGatesOff"
