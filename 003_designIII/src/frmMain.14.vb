@@ -292,6 +292,16 @@ Partial Public Class frmMain
         ChangeSensorSetting(Sub() stateOut.AvgReset = True)
     End Sub
 
+    ''' <summary>
+    ''' The Tag of each Update Rate item is the tmrMeas interval in ms.
+    ''' </summary>
+    Private Sub mnuUpdateRate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+            mnuVerySlowUpdateRate.Click, mnuSlowUpdateRate.Click, mnuMediumUpdateRate.Click, mnuFastUpdateRate.Click, mnuFastestUpdateRate.Click
+        tmrMeas.Interval = CInt(CType(sender, ToolStripMenuItem).Tag)
+        UncheckChildMenus(mnuUpdateRate)
+        CType(sender, ToolStripMenuItem).Checked = True
+    End Sub
+
 #End Region
 
 End Class

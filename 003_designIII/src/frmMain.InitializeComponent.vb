@@ -692,14 +692,20 @@ Partial Public Class frmMain
         Me.mnuUpdateRate.Name = "mnuUpdateRate"
         Me.mnuUpdateRate.Text = "Update Rate"
         Me.mnuVerySlowUpdateRate.Name = "mnuVerySlowUpdateRate"
+        Me.mnuVerySlowUpdateRate.Tag = 1000
         Me.mnuVerySlowUpdateRate.Text = "Very Slow"
         Me.mnuSlowUpdateRate.Name = "mnuSlowUpdateRate"
+        Me.mnuSlowUpdateRate.Tag = 500
         Me.mnuSlowUpdateRate.Text = "Slow"
         Me.mnuMediumUpdateRate.Name = "mnuMediumUpdateRate"
+        Me.mnuMediumUpdateRate.Tag = 250
         Me.mnuMediumUpdateRate.Text = "Medium"
         Me.mnuFastUpdateRate.Name = "mnuFastUpdateRate"
+        Me.mnuFastUpdateRate.Tag = 100
+        Me.mnuFastUpdateRate.Checked = True
         Me.mnuFastUpdateRate.Text = "Fast"
         Me.mnuFastestUpdateRate.Name = "mnuFastestUpdateRate"
+        Me.mnuFastestUpdateRate.Tag = 50
         Me.mnuFastestUpdateRate.Text = "Fastest"
         '
         'mnuDisplay

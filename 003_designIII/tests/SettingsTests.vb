@@ -232,4 +232,13 @@ Public Class SettingsTests
         Assert.True(fx.WaitFor(Function() f.stateIn.AvgMode = avgMode AndAlso f.stateIn.Averages = CInt(f.cboAverages.Text), 5000))
     End Sub
 
+    <Fact>
+    Public Sub UpdateRateSetsTheMeasurementTimer()
+        fx.UI(Sub() f.mnuSlowUpdateRate.PerformClick())
+        Assert.Equal(500, fx.UI(Function() f.tmrMeas.Interval))
+        Assert.False(fx.UI(Function() f.mnuFastUpdateRate.Checked))
+        fx.UI(Sub() f.mnuFastUpdateRate.PerformClick())
+        Assert.Equal(100, fx.UI(Function() f.tmrMeas.Interval))
+    End Sub
+
 End Class
