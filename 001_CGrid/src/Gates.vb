@@ -498,6 +498,7 @@ Public Class Gates
         Dim xLo, xHi As Single
 
         gpen = New System.Drawing.Pen(m_gates(idx).Color, -1)
+        MakeHairline(gpen, g)
 
         grid.GetGridBoundary(x1, y1, x2, y2)
 

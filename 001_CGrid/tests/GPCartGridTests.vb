@@ -230,6 +230,14 @@ Public Class GPCartGridTests
         Assert.True(Seen(bmp, 124, 200, Function(c) c.R > 100 And c.G > 100 And c.B < 60))
         Assert.True(Seen(bmp, 214, 200, Function(c) c.R > 100 And c.G > 100 And c.B < 60))
         Assert.False(Seen(bmp, 295, 200, Function(c) c.G > 100 And c.B > 100 And c.R < 60))
+
+        ' on a grid in seconds the sides stay lines: nothing yellow between them
+        g.GridDefinitionTmAmp = New Single() {0, 20, 0.0001, -80}
+        g.Trace = Array.ConvertAll(Pulses(30, 0), Function(q) New PointF(q.X * 0.000001F, q.Y))
+        g.GateOn(0, New Single() {0.000022, 0.000042})
+        bmp = g.Render()
+        Assert.True(Seen(bmp, 124, 200, Function(c) c.R > 100 And c.G > 100 And c.B < 60))
+        Assert.False(Seen(bmp, 169, 200, Function(c) c.R > 100 And c.G > 100 And c.B < 60))
     End Sub
 
     <Fact>

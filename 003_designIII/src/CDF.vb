@@ -208,7 +208,14 @@ Namespace Global.CDF
         ''' </summary>
         Public Shared Sub CDF(ByVal tr() As PointF, ByVal data() As PointF, ByVal minPwr As Single, _
                               ByVal maxPwr As Single, ByRef scale As Single)
-            Dim s() As Single = SortedSamples(data)
+            FillCDF(tr, SortedSamples(data), minPwr, maxPwr)
+            scale = 1.0!
+        End Sub
+
+        ''' <summary>
+        ''' The CDF of the sorted samples s into tr; Y is 0 throughout when there are none.
+        ''' </summary>
+        Private Shared Sub FillCDF(ByVal tr() As PointF, ByVal s() As Single, ByVal minPwr As Single, ByVal maxPwr As Single)
             Dim n As Integer = 0
 
             For k As Integer = 0 To tr.Length - 1
@@ -218,7 +225,6 @@ Namespace Global.CDF
                 Loop
                 tr(k).Y = CSng(IIf(s.Length = 0, 0.0!, n / s.Length))
             Next
-            scale = 1.0!
         End Sub
 
         ''' <summary>
@@ -228,7 +234,8 @@ Namespace Global.CDF
                                ByVal maxPwr As Single, ByRef scale As Single)
             Dim s() As Single = SortedSamples(data)
 
-            CDF(tr, data, minPwr, maxPwr, scale)
+            FillCDF(tr, s, minPwr, maxPwr)
+            scale = 1.0!
             If s.Length = 0 Then Exit Sub
             For k As Integer = 0 To tr.Length - 1
                 tr(k).Y = 1.0! - tr(k).Y

@@ -299,6 +299,21 @@ Namespace Global.PwrMeasHiLvl
             Return MaxY(tr, r, r + m - 1) - ToDbm(MeanLin(tr, r, f - 1))
         End Function
 
+        ''' <summary>
+        ''' Mean power (linear) of the first complete pulse over that of the middle half of the time
+        ''' from its falling edge to the next rising edge, where neither edge adds to the off power,
+        ''' in dB.
+        ''' </summary>
+        Public Shared Function OnOffRatio(ByVal tr() As PointF, ByVal leftUs As Double, _
+                                          ByVal rightUs As Double, ByVal critDb As Double) As Double
+            Dim e As PulseEdges = FindEdges(tr, leftUs, rightUs, critDb)
+            Dim r As Integer, f As Integer, q As Integer
+
+            If Not FirstPulse(e, r, f) OrElse e.rising.Count < 2 Then Return Double.NaN
+            q = (e.rising(1) - f) \ 4
+            Return ToDbm(MeanLin(tr, r, f - 1) / MeanLin(tr, f + q, e.rising(1) - 1 - q))
+        End Function
+
     End Class
 
 End Namespace

@@ -132,21 +132,12 @@ Partial Public Class frmMain
 #Region "Pointer Mode"
 
     ''' <summary>
-    ''' The ToolStrip twins of mnuHiLite, mnuMkrs and mnuGates (Tag = PTR_MODE), as
-    ''' rbPointerMode_click: marker mode turns marker 1 on when no marker is active, gate mode gate A
-    ''' when no gate is.
+    ''' The ToolStrip twins of mnuHiLite, mnuMkrs and mnuGates do what rbPointerMode_click does for
+    ''' their twin.
     ''' </summary>
     Private Sub tsBtnPointerMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
             tsBtnHiLite.Click, tsBtnMkrs.Click, tsBtnGates.Click
-        Dim m As PTR_MODE = CType(CType(sender, ToolStripButton).Tag, PTR_MODE)
-
-        SetPointerMode(m)
-        If m = PTR_MODE.MARKERS And m_idxActiveMarker = -1 Then
-            mnuMkr1Nml.PerformClick()
-        ElseIf m = PTR_MODE.GATES And m_idxActiveGate = -1 Then
-            SetGateButtonOn(mnuGateA)
-            TurnGateOn(1)
-        End If
+        rbPointerMode_click(If(sender Is tsBtnMkrs, mnuMkrs, If(sender Is tsBtnGates, mnuGates, mnuHiLite)), e)
     End Sub
 
     ''' <summary>

@@ -112,54 +112,12 @@ Partial Public Class frmMain
             .CF = If(noPulse, Double.NaN, CrestFactor(lt, rt))
             .DroopVal = If(noPulse, Double.NaN, Droop(lt, rt))
             .OverShootVal = If(noPulse, Double.NaN, OverShoot(lt, rt))
-            .OnOffRatioVal = If(noPulse, Double.NaN, OnOffRatio())
+            .OnOffRatioVal = If(noPulse, Double.NaN, PwrMeasHiLvl.PWR_MEAS.OnOffRatio(pts, lt, rt, PULSE_RF_CRIT))
             .DCVal = If(noPulse, Double.NaN, DutyCycle(lt, rt))
         End With
         pgAutoMeasure.SelectedObject = autoMeasRslt
         pgAutoMeasure.Refresh()
     End Sub
-
-    ''' <summary>
-    ''' On-off ratio of the first complete cycle of pts in dB: the mean power (linear) from its
-    ''' rising to its falling edge over that of the middle half of the time from the falling edge
-    ''' to the next rising edge, where neither edge adds to the off power. The edges are where the
-    ''' trace crosses PULSE_RF_CRIT dB below its highest point, as for the other pulse
-    ''' measurements. NaN when the trace holds no complete cycle.
-    ''' </summary>
-    Private Function OnOffRatio() As Double
-        Dim lvl As Double = Double.NegativeInfinity
-        Dim edges As New List(Of Integer)
-        Dim q As Integer
-
-        For i As Integer = 0 To UBound(pts)
-            If pts(i).Y > lvl Then lvl = pts(i).Y
-        Next
-        lvl -= PULSE_RF_CRIT
-
-        ' edges: the first sample past a rising, the next falling and the next rising edge.
-        For i As Integer = 1 To UBound(pts)
-            If (pts(i).Y >= lvl) <> (pts(i - 1).Y >= lvl) And (edges.Count > 0 Or pts(i).Y >= lvl) Then
-                edges.Add(i)
-                If edges.Count = 3 Then
-                    q = (edges(2) - edges(1)) \ 4
-                    Return 10.0# * Math.Log10(MeanMw(edges(0), edges(1) - 1) / MeanMw(edges(1) + q, edges(2) - 1 - q))
-                End If
-            End If
-        Next
-        Return Double.NaN
-    End Function
-
-    ''' <summary>
-    ''' Mean power in mW of pts(a) to pts(b).
-    ''' </summary>
-    Private Function MeanMw(ByVal a As Integer, ByVal b As Integer) As Double
-        Dim sum As Double = 0
-
-        For i As Integer = a To b
-            sum += Math.Pow(10.0#, pts(i).Y / 10.0#)
-        Next
-        Return sum / (b - a + 1)
-    End Function
 
 #End Region
 

@@ -220,13 +220,15 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The control as the screen shows it, copied as the CDF print copies it. A screen copy leaves
-    ''' every pixel opaque; where nothing was copied the control draws itself into the bitmap.
+    ''' The control as the screen shows it, for the grid and CDF prints. A screen copy leaves every
+    ''' pixel opaque; where nothing was copied the control draws itself into the bitmap.
     ''' </summary>
     Private Function CaptureControl(ByVal ctl As Control) As Bitmap
         Dim pdSource As Point = ctl.PointToScreen(New Point(0, 0))
         Dim bmp As New Bitmap(ctl.Width, ctl.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
+        ' Handle 0 gives the DC of the whole screen. It is released with ReleaseDC right after the
+        ' copy.
         Dim srcContext As Int32 = GetDC(0)
         Dim dstContext As IntPtr = g.GetHdc()
 

@@ -164,9 +164,6 @@ Partial Public Class frmMain
 
         Dim fontColor As Color
 
-        Dim pdSource As Point
-        Dim bmRect As Rectangle
-
 
         If Not CdfDisplay1.Visible Then
             ' The capture below reads pixels from the screen, so the display has to be showing
@@ -206,24 +203,7 @@ Partial Public Class frmMain
         CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 10.0!)
 
         'capture an image of CdfDisplay
-        pdSource = CdfDisplay1.PointToScreen(New Point(0, 0))
-        bmRect = New Rectangle(pdSource.X, pdSource.Y, _
-       CdfDisplay1.Size.Width, CdfDisplay1.Size.Height)
-
-        printBMP = New Bitmap(bmRect.Width, bmRect.Height)
-
-        Dim g As Graphics = Graphics.FromImage(printBMP)
-        Dim dstContext As IntPtr
-        ' Handle 0 gives the DC of the whole screen. It is released with ReleaseDC right after the
-        ' copy.
-        Dim srcContext As Int32 = GetDC(0)
-
-        dstContext = g.GetHdc()
-        BitBlt(dstContext.ToInt32, 0, 0, bmRect.Width, bmRect.Height, srcContext, pdSource.X, pdSource.Y, SRCCOPY)
-        g.ReleaseHdc(dstContext)
-        ReleaseDC(0, srcContext)
-        ' A screen copy leaves every pixel opaque; where nothing was copied the display draws itself.
-        If printBMP.GetPixel(0, 0).A = 0 Then CdfDisplay1.DrawToBitmap(printBMP, New Rectangle(0, 0, bmRect.Width, bmRect.Height))
+        printBMP = CaptureControl(CdfDisplay1)
 
         PD = New System.Drawing.Printing.PrintDocument
 

@@ -588,7 +588,6 @@ Partial Public Class frmMain
         Me.ToolStripButton8 = New System.Windows.Forms.ToolStripDropDownButton()
         Me.QuickStartGuideToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ProductManualToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.hlpProvider = New System.Windows.Forms.HelpProvider()
         Me.ToolStripSeparator90 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsBtnSetTimeOut = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator91 = New System.Windows.Forms.ToolStripSeparator()
@@ -1587,15 +1586,12 @@ Partial Public Class frmMain
         Me.ToolStripLabel1.Text = "Pointer:"
         Me.tsBtnHiLite.Checked = True
         Me.tsBtnHiLite.Name = "tsBtnHiLite"
-        Me.tsBtnHiLite.Tag = 0
         Me.tsBtnHiLite.Text = "Highlight"
         Me.ToolStripSeparator73.Name = "ToolStripSeparator73"
         Me.tsBtnMkrs.Name = "tsBtnMkrs"
-        Me.tsBtnMkrs.Tag = 1
         Me.tsBtnMkrs.Text = "Markers"
         Me.ToolStripSeparator74.Name = "ToolStripSeparator74"
         Me.tsBtnGates.Name = "tsBtnGates"
-        Me.tsBtnGates.Tag = 2
         Me.tsBtnGates.Text = "Gates"
         '
         'tsBtnHighLightSpan

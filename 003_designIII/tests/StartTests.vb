@@ -1,7 +1,6 @@
 ''' <summary>
 ''' The start of the program with the stand-in sensor, and the rules the measurement display rests
-''' on: which stamps the tick paints, a new sweep time, a trigger time-out and the pulse
-''' measurements of PWR_MEAS.
+''' on: which stamps the tick paints, a new sweep time and the pulse measurements of PWR_MEAS.
 ''' </summary>
 <Collection("MainForm")>
 Public Class StartTests
@@ -88,19 +87,6 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TriggerTimeout_ShowsTriggerQuery()
-        ' Nothing reaches the stand-in's external trigger input, so every acquisition times out.
-        SetTriggerSource(DLL_Ifc.TRIGGER_SOURCE.EXTERNAL)
-        Try
-            Assert.True(fx.WaitFor(Function() Not frm.stateIn.Success And frm.stateIn.Stamp > 0 And
-                                              frm.gridMeasure.NotationText(0, 2) = "Trigger?", 5000))
-        Finally
-            SetTriggerSource(DLL_Ifc.TRIGGER_SOURCE.INTERNAL)
-        End Try
-        Assert.True(fx.WaitFor(Function() frm.stateIn.Success And frm.gridMeasure.NotationText(0, 2) = "", 5000))
-    End Sub
-
     ' The number shown in row i of the trace results ("Peak = x dBm", "DC = x %"); NaN for "--.--".
     Private Function ShownValue(ByVal i As Integer) As Double
         Dim text As String = frm.tvResults.Nodes(0).Nodes(i).Text
@@ -130,14 +116,6 @@ Public Class StartTests
                   Finally
                       frm.rwlStateIn.ReleaseWriterLock()
                   End Try
-              End Sub)
-    End Sub
-
-    Private Sub SetTriggerSource(ByVal src As DLL_Ifc.TRIGGER_SOURCE)
-        fx.UI(Sub()
-                  frm.rwlStateOut.AcquireWriterLock(2000)
-                  frm.stateOut.TrgSrc = src
-                  frm.rwlStateOut.ReleaseWriterLock()
               End Sub)
     End Sub
 

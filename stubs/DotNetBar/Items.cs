@@ -14,12 +14,8 @@ namespace DevComponents.DotNetBar
 	/// </summary>
 	public class BaseItem : Component
 	{
-		static ToolTip tips;
-
 		string text = "";
-		string tooltip = "";
 		bool visible = true;
-		bool enabled = true;
 		Control view;
 
 		public string Name { get; set; }
@@ -44,18 +40,6 @@ namespace DevComponents.DotNetBar
 			set { visible = value; if (view != null) view.Visible = value; OnChanged(); }
 		}
 
-		public bool Enabled
-		{
-			get { return enabled; }
-			set { enabled = value; if (view != null) view.Enabled = value; }
-		}
-
-		public string Tooltip
-		{
-			get { return tooltip; }
-			set { tooltip = value ?? ""; if (view != null) tips.SetToolTip(view, tooltip); }
-		}
-
 		/// <summary>The control that shows this item, made on first use.</summary>
 		internal Control View
 		{
@@ -66,9 +50,6 @@ namespace DevComponents.DotNetBar
 					view = CreateView();
 					view.Text = text;
 					view.Visible = visible;
-					view.Enabled = enabled;
-					if (tips == null) tips = new ToolTip();
-					tips.SetToolTip(view, tooltip);
 					view.MouseDown += delegate (object s, MouseEventArgs e) { OnMouseDown(e); };
 					view.MouseUp += delegate (object s, MouseEventArgs e) { OnMouseUp(e); };
 				}
@@ -129,16 +110,6 @@ namespace DevComponents.DotNetBar
 		bool isChecked;
 		Image image;
 
-		public ButtonItem()
-		{
-		}
-
-		public ButtonItem(string name, string text)
-		{
-			Name = name;
-			Text = text;
-		}
-
 		public bool Checked
 		{
 			get { return isChecked; }
@@ -175,8 +146,6 @@ namespace DevComponents.DotNetBar
 		int value;
 		bool pushing;
 
-		public event EventHandler ValueChanged;
-
 		public int Minimum
 		{
 			get { return minimum; }
@@ -197,7 +166,6 @@ namespace DevComponents.DotNetBar
 				if (this.value == value) return;
 				this.value = value;
 				Push();
-				if (ValueChanged != null) ValueChanged(this, EventArgs.Empty);
 			}
 		}
 
