@@ -259,8 +259,22 @@ Partial Public Class frmMain
 #Region "Help and Copy"
 
     Private Sub ProductManualToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProductManualToolStripMenuItem.Click
-        System.Diagnostics.Process.Start(System.IO.Path.GetDirectoryName(Application.ExecutablePath) & _
-                                        LB_480_PRODUCT_MANUAL_FILE_NAME)
+        OpenDocument(LB_480_PRODUCT_MANUAL_FILE_NAME)
+    End Sub
+
+    ''' <summary>
+    ''' Opens a document that lies beside the exe with the desktop's viewer. The file name constants
+    ''' begin with "\". On Unix a shell start of a file tries to run it, so xdg-open is handed the
+    ''' document's full path there.
+    ''' </summary>
+    Private Sub OpenDocument(ByVal fileName As String)
+        Dim docPath As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), fileName.TrimStart("\"c))
+
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & docPath & """")
+        Else
+            System.Diagnostics.Process.Start(docPath)
+        End If
     End Sub
 
     Private Sub PanoramicTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PanoramicTraceToolStripMenuItem.Click

@@ -243,10 +243,9 @@ Partial Public Class frmMain
                                 bA = CLng(UBound(pts) * (StrtG / pts(UBound(pts)).X))
                                 bB = CLng(UBound(pts) * (EndG / pts(UBound(pts)).X))
 
-                                ' VB gives an upper bound here, so measPts holds bB - bA + 2
-                                ' points. The copy reads pts from bA through bB + 1, so bB + 1
-                                ' must not pass UBound(pts).
-                                ReDim measPts(bB - bA + 1)       ' Set the length of the measPts array to be the amount we wish to copy
+                                ' VB gives an upper bound here, so measPts holds the bB - bA + 1
+                                ' points from bA through bB.
+                                ReDim measPts(bB - bA)       ' Set the length of the measPts array to be the amount we wish to copy
                                 Array.Copy(pts, bA, measPts, 0, measPts.Length)
 
                                 AddCDFData(measPts)
@@ -274,7 +273,7 @@ Partial Public Class frmMain
                                 bA = CLng(UBound(pts) * (StrtG / pts(UBound(pts)).X))
                                 bB = CLng(UBound(pts) * (EndG / pts(UBound(pts)).X))
 
-                                ReDim measPts(bB - bA + 1)
+                                ReDim measPts(bB - bA)
 
                                 Array.Copy(pts, bA, measPts, 0, measPts.Length)
 
@@ -303,7 +302,7 @@ Partial Public Class frmMain
                                 bA = CLng(UBound(pts) * (StrtG / pts(UBound(pts)).X))
                                 bB = CLng(UBound(pts) * (EndG / pts(UBound(pts)).X))
 
-                                ReDim measPts(bB - bA + 1)
+                                ReDim measPts(bB - bA)
 
                                 Array.Copy(pts, bA, measPts, 0, measPts.Length)
 
@@ -332,7 +331,7 @@ Partial Public Class frmMain
                                 bA = CLng(UBound(pts) * (StrtG / pts(UBound(pts)).X))
                                 bB = CLng(UBound(pts) * (EndG / pts(UBound(pts)).X))
 
-                                ReDim measPts(bB - bA + 1)
+                                ReDim measPts(bB - bA)
                                 Array.Copy(pts, bA, measPts, 0, measPts.Length)
 
                                 AddCDFData(measPts)
@@ -360,7 +359,7 @@ Partial Public Class frmMain
                                 bA = CLng(UBound(pts) * (StrtG / pts(UBound(pts)).X))
                                 bB = CLng(UBound(pts) * (EndG / pts(UBound(pts)).X))
 
-                                ReDim measPts(bB - bA + 1)
+                                ReDim measPts(bB - bA)
                                 Array.Copy(pts, bA, measPts, 0, measPts.Length)
 
                                 AddCDFData(measPts)

@@ -241,10 +241,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuQSG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQSG.Click, QuickStartGuideToolStripMenuItem.Click
-        ' GetDirectoryName returns the folder without a trailing separator, so the file name
-        ' constant must begin with one.
-        System.Diagnostics.Process.Start(Path.GetDirectoryName(Application.ExecutablePath) & _
-                                        LB_480_QUICK_START_FILE_NAME)
+        OpenDocument(LB_480_QUICK_START_FILE_NAME)
 
     End Sub
 #Region " MagicButton "

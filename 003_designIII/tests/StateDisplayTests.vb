@@ -240,6 +240,62 @@ Public Class StateDisplayTests
     End Sub
 
     <Fact>
+    Public Sub CdfRunFromAGateEndingOnTheTracesLastPointTakesTheGatesPoints()
+        Try
+            fx.UI(Sub()
+                      Dim span As Single = f.gridPanorama.GridDefinitionTmAmp(2)
+                      f.mnuPWA.PerformClick()
+                      f.gridMeasure.GatePosition(0) = New Single() {span / 2, span}
+                      f.docCDF.Selected = True
+                      f.cboCDFDataSource.SelectedIndex = 3
+                      f.udCDF.Value = 2
+                      f.btnRunCDF.PerformClick()
+                  End Sub)
+            Assert.True(fx.WaitFor(Function() f.lblCDFRunCount.Text = "Runs Left: 0", 20000))
+            fx.UI(Sub()
+                      Dim last As Integer = UBound(f.gridPanorama.Trace)
+                      Dim cdfPts() As PointF = CType(GetType(frmMain).GetField("cdfPts", NP).GetValue(f), PointF())
+                      Assert.Equal(2 * (last - CInt(last / 2) + 1), cdfPts.Length)
+                  End Sub)
+        Finally
+            fx.UI(Sub()
+                      f.mnuReallyOffA.PerformClick()
+                      f.cboCDFDataSource.SelectedIndex = 0
+                      f.docMeasurement.Selected = True
+                  End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An xdg-open first in PATH writes down the path it is handed.
+    ''' </summary>
+    <Fact>
+    Public Sub HelpItemsOpenTheirDocumentsBesideTheExe()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "help-" & Guid.NewGuid().ToString("N"))
+        Dim opened As String = IO.Path.Combine(dir, "opened")
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Dim exeDir As String = IO.Path.GetDirectoryName(Application.ExecutablePath)
+
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x " & IO.Path.Combine(dir, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
+        Try
+            fx.UI(Sub() f.QuickStartGuideToolStripMenuItem.PerformClick())
+            fx.UI(Sub() f.ProductManualToolStripMenuItem.PerformClick())
+            Dim until As Date = Now.AddSeconds(10)
+            While (Not IO.File.Exists(opened) OrElse IO.File.ReadAllLines(opened).Length < 2) AndAlso Now < until
+                Threading.Thread.Sleep(50)
+            End While
+            Assert.Equal(New String() {IO.Path.Combine(exeDir, "Pulse Profiling Quick Start Guide  4_5.pdf"), _
+                                       IO.Path.Combine(exeDir, "Pulse Profiling Product Manual  4_5.pdf")}, IO.File.ReadAllLines(opened))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PrintPageDrawsTheCapturedGrid()
         fx.UI(Sub()
                   f.tsmiGray.PerformClick()
