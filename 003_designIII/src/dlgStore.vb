@@ -14,6 +14,8 @@ Public Class dlgStore
     End Property
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ' The number the box shows: Mono keeps Value at its old number after typing until validation.
+        Register = CInt(Val(nudRegister.Text))
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

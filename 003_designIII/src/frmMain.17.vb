@@ -77,7 +77,8 @@ Partial Public Class frmMain
 
         ReadCurrentStateFromReg(reg, iniFile)
 
-        tmrMeas.Enabled = contSweep
+        ' tmrMeas runs until the recall is finished, in single sweep too.
+        tmrMeas.Enabled = contSweep Or RECALL_IN_PROGRESS
         tmrSingleSweep.Enabled = Not tmrMeas.Enabled
     End Sub
 
@@ -245,10 +246,14 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' One page: printBMP at the top left of the margins, as large as fits in horzPrtSize by
-    ''' vertPrtSize inches (the page unit is a hundredth of an inch) without changing its shape.
+    ''' vertPrtSize inches (the page unit is a hundredth of an inch) and within the margins, without
+    ''' changing its shape. The margins are also kept inside the page by the left and top margin:
+    ''' Mono's preview can give landscape margins on a portrait page.
     ''' </summary>
     Private Sub PD_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PD.PrintPage
-        Dim fit As Single = Math.Min(horzPrtSize * 100.0! / printBMP.Width, vertPrtSize * 100.0! / printBMP.Height)
+        Dim area As Rectangle = Rectangle.Intersect(e.MarginBounds, Rectangle.Inflate(e.PageBounds, -e.MarginBounds.Left, -e.MarginBounds.Top))
+        Dim fit As Single = Math.Min(Math.Min(horzPrtSize * 100.0!, area.Width) / printBMP.Width, _
+                                     Math.Min(vertPrtSize * 100.0!, area.Height) / printBMP.Height)
 
         e.Graphics.DrawImage(printBMP, e.MarginBounds.Left, e.MarginBounds.Top, printBMP.Width * fit, printBMP.Height * fit)
         e.HasMorePages = False

@@ -55,8 +55,11 @@ Partial Public Class frmMain
                 rwlStateIn.ReleaseReaderLock()
             End Try
 
-            ' Check if allowed to make a measurement -- this disables the timer in single sweep mode
-            If Not contSweep Then tmrMeas.Enabled = False
+            ' Check if allowed to make a measurement -- this disables the timer in single sweep mode.
+            ' While a recall is in progress it runs on and arms a sweep at each tick, so that the
+            ' recall finishes as it does in continuous sweep.
+            If Not contSweep Then tmrMeas.Enabled = RECALL_IN_PROGRESS
+            If Not contSweep And RECALL_IN_PROGRESS Then m_measTrg.Set()
 
             ' Check whether we are restarting and should skip the measurement
 

@@ -194,9 +194,8 @@ Partial Public Class frmMain
 #End Region
         PaintTheTrace()
 
-        tmrMeas.Enabled = True
-        ' tmrMeas was just enabled, so single sweep always ends up off after a recall,
-        ' whatever contSweep holds.
+        ' The timers go back to the sweep mode that contSweep holds.
+        tmrMeas.Enabled = contSweep
         tmrSingleSweep.Enabled = CBool(IIf(tmrMeas.Enabled = True, False, True))
     End Sub
 #End Region

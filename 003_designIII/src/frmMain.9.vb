@@ -331,8 +331,9 @@ Partial Public Class frmMain
         rwlStateOut.ReleaseWriterLock()
 
 
-        ' Exactly one timer ends up enabled: continuous sweep or single sweep.
-        tmrMeas.Enabled = contSweep
+        ' Exactly one timer ends up enabled: continuous sweep or single sweep. tmrMeas runs until the
+        ' recall of the state at closing is finished, in single sweep too.
+        tmrMeas.Enabled = contSweep Or RECALL_IN_PROGRESS
         tmrSingleSweep.Enabled = Not tmrMeas.Enabled
 
     End Sub

@@ -1753,7 +1753,7 @@ Partial Public Class frmMain
         '
         'ToolStrip3
         '
-        Me.ToolStrip3.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbtnStoreRegister, Me.ToolStripSeparator78, Me.tsbtnRecall, Me.ToolStripSeparator79, Me.tsbtnStoreByName, Me.ToolStripSeparator80, Me.tsbntRecallName, Me.ToolStripSeparator81, Me.ToolStripButton15, Me.ToolStripSeparator93, Me.ToolStripButton13, Me.ToolStripSeparator85, Me.tsBtnHideMenus, Me.ToolStripSeparator82, Me.ToolStripButton8, Me.ToolStripSeparator84, Me.ToolStripButton10, Me.ToolStripSeparator21, Me.ToolStripButton12})
+        Me.ToolStrip3.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbtnStoreRegister, Me.ToolStripSeparator78, Me.tsbtnRecall, Me.ToolStripSeparator79, Me.tsbtnStoreByName, Me.ToolStripSeparator80, Me.tsbntRecallName, Me.ToolStripSeparator81, Me.ToolStripButton13, Me.ToolStripSeparator85, Me.tsBtnHideMenus, Me.ToolStripSeparator82, Me.ToolStripButton8, Me.ToolStripSeparator84, Me.ToolStripButton10, Me.ToolStripSeparator21, Me.ToolStripButton12})
         Me.ToolStrip3.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ToolStrip3.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
         Me.ToolStrip3.Name = "ToolStrip3"

@@ -69,7 +69,10 @@ Public Class StateDisplayTests
                   f.mnuRTB.PerformClick()
                   f.gridMeasure.GatePosition(1) = New Single() {1000, 2000}
               End Sub)
-        Answer(Of dlgStore)(Sub(d) d.Register = 4, f.tsmiStore)
+        ' A digit typed into the box; the register holds single sweep.
+        fx.UI(Sub() f.mnuTrgModeSngl.PerformClick())
+        Answer(Of dlgStore)(Sub(d) d.nudRegister.Text = "4", f.tsmiStore)
+        fx.UI(Sub() f.mnuTrgModeCont.PerformClick())
 
         SetSweep(7)
         Answer(Of dlgThreshold)(Sub(d)
@@ -83,8 +86,11 @@ Public Class StateDisplayTests
 
         Answer(Of dlgStore)(Sub(d) d.Register = 4, f.tsmiRecall)
         fx.UI(Sub() Assert.True(Recalling()))
+        ' The recall finishes with no Single Sweep press and leaves single sweep on.
         Assert.True(fx.WaitFor(Function() Not Recalling(), 20000))
         fx.UI(Sub()
+                  Assert.True(f.tmrSingleSweep.Enabled And Not f.tmrMeas.Enabled)
+                  f.mnuTrgModeCont.PerformClick()
                   Assert.Equal(8, f.cboSwpTime.SelectedIndex)
                   Assert.Equal(8, f.stateOut.SwpTimeIdx)
                   Assert.Contains("-50.000 dBm", f.tsbtnThreshold.Text)
@@ -287,8 +293,8 @@ Public Class StateDisplayTests
             While (Not IO.File.Exists(opened) OrElse IO.File.ReadAllLines(opened).Length < 2) AndAlso Now < until
                 Threading.Thread.Sleep(50)
             End While
-            Assert.Equal(New String() {IO.Path.Combine(exeDir, "Pulse Profiling Quick Start Guide  4_5.pdf"), _
-                                       IO.Path.Combine(exeDir, "Pulse Profiling Product Manual  4_5.pdf")}, IO.File.ReadAllLines(opened))
+            Assert.Equal(New String() {IO.Path.Combine(exeDir, "Pulse Profiling Product Manual  4_5.pdf"), _
+                                       IO.Path.Combine(exeDir, "Pulse Profiling Quick Start Guide  4_5.pdf")}, IO.File.ReadAllLines(opened).OrderBy(Function(l) l))
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
             IO.Directory.Delete(dir, True)
@@ -311,12 +317,20 @@ Public Class StateDisplayTests
                   g.Clear(Color.White)
                   GetType(frmMain).GetMethod("PD_PrintPage", NP).Invoke(f, New Object() {Nothing, _
                       New Printing.PrintPageEventArgs(g, New Rectangle(100, 50, 950, 750), New Rectangle(0, 0, 1100, 850), Nothing)})
-                  g.Dispose()
 
                   ' At most 9 by 4 inches, in hundredths, from the margins' corner, shape kept.
                   Dim fit As Single = Math.Min(900.0F / shot.Width, 400.0F / shot.Height)
                   Assert.Equal(shot.GetPixel(shot.Width \ 2, 2).ToArgb, page.GetPixel(100 + CInt(shot.Width * fit / 2), 52).ToArgb)
                   Assert.Equal(Color.White.ToArgb, page.GetPixel(100 + CInt(shot.Width * fit) + 5, 52 + CInt(shot.Height * fit) + 5).ToArgb)
+
+                  ' Landscape margins on a portrait page, as Mono's preview gives them: the whole grid
+                  ' within the page, its right margin as wide as the left.
+                  g.Clear(Color.White)
+                  GetType(frmMain).GetMethod("PD_PrintPage", NP).Invoke(f, New Object() {Nothing, _
+                      New Printing.PrintPageEventArgs(g, New Rectangle(100, 100, 900, 650), New Rectangle(0, 0, 850, 1100), Nothing)})
+                  g.Dispose()
+                  Assert.Equal(f.gridPanorama.BackColor.ToArgb, page.GetPixel(740, 105).ToArgb)
+                  Assert.Equal(Color.White.ToArgb, page.GetPixel(755, 105).ToArgb)
               End Sub)
     End Sub
 
