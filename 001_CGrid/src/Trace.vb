@@ -852,11 +852,12 @@ Public Class Trace
 
             ' PAINT THE MARKERS
             For i = 0 To 9
-               ' Markers snap to the nearest sample after the cleanup above, so they take the
-               ' replaced Y values. A delta marker also snaps its delta position.
-               If (m_mkrs.MkrState(i) <> Markers.MkrStates.OFF) Then _
+               ' A marker within the trace's first and last X snaps to the nearest sample after the
+               ' cleanup above, so it takes the replaced Y values; a delta marker's delta position
+               ' does the same. Outside them a marker keeps its place, out of view.
+               If (m_mkrs.MkrState(i) <> Markers.MkrStates.OFF) And WithinX(m_mkrs.MkrPos(i).X) Then _
                   m_mkrs.MkrPos(i) = m_trace(Markers.IndexOfClosestX(m_mkrs.MkrPos(i).X, Me))
-               If (m_mkrs.MkrState(i) = Markers.MkrStates.DELTA) Then _
+               If (m_mkrs.MkrState(i) = Markers.MkrStates.DELTA) And WithinX(m_mkrs.DeltaAbsPos(i).X) Then _
                   m_mkrs.DeltaAbsPos(i) = m_trace(Markers.IndexOfClosestX(m_mkrs.DeltaAbsPos(i).X, Me))
 
                ' Visibility is tested after snapping, on the new position.
@@ -967,12 +968,13 @@ Public Class Trace
                m_mkrs.MkrPos(i) = m_trace(idx)
             End If
          ElseIf (m_mkrs.MkrState(i) = Markers.MkrStates.DELTA) Then
-            ' The range test uses the delta position, yet both the main and the delta position are
-            ' snapped.
-            If (m_mkrs.DeltaAbsPos(i).X > pts(0).X And m_mkrs.DeltaAbsPos(i).X < pts(pts.GetUpperBound(0)).X) Then
+            ' The main and the delta position are each tested and snapped on their own.
+            If (m_mkrs.MkrPos(i).X > pts(0).X And m_mkrs.MkrPos(i).X < pts(pts.GetUpperBound(0)).X) Then
                'Find the closest data point to the mkr's pos and set the marker to that position
                idx = Markers.IndexOfClosestX(m_mkrs.MkrPos(i).X, Me)
                m_mkrs.MkrPos(i) = m_trace(idx)
+            End If
+            If (m_mkrs.DeltaAbsPos(i).X > pts(0).X And m_mkrs.DeltaAbsPos(i).X < pts(pts.GetUpperBound(0)).X) Then
                'Find the closest data point to the delta marker's Absolute pos and
                'set the delta marker's next new position
                idx = Markers.IndexOfClosestX(m_mkrs.DeltaAbsPos(i).X, Me)
@@ -983,16 +985,28 @@ Public Class Trace
 
       ' LOCATE AND RESET THE NEW LOCATION OF ANY ON GATES
       For i = 0 To 4
-         ' Every gate is snapped, on or off. Each side moves to the X of its nearest data point.
+         ' Only a gate that is on is snapped. Each side within the new data's X range moves to the
+         ' X of its nearest data point; a side outside it keeps its place.
+         If (m_gates.GateState(i) = Gates.GATE_STATES.OFF) Then Continue For
          gateIdx = New Single(1) {}
          gateByIndexX = New Single(1) {}
          gateIdx(0) = Gates.IndexOfClosestX(m_gates.GatePosition(i)(0), Me)
          gateIdx(1) = Gates.IndexOfClosestX(m_gates.GatePosition(i)(1), Me)
          gateByIndexX(0) = m_trace(CInt(gateIdx(0))).X
          gateByIndexX(1) = m_trace(CInt(gateIdx(1))).X
+         For side As Integer = 0 To 1
+            If Not WithinX(m_gates.GatePosition(i)(side)) Then gateByIndexX(side) = m_gates.GatePosition(i)(side)
+         Next side
          m_gates.GatePosition(i) = gateByIndexX
       Next i
    End Sub
+
+   ''' <summary>
+   ''' True when x lies within the trace's first and last X.
+   ''' </summary>
+   Private Function WithinX(ByVal x As Single) As Boolean
+      Return x >= m_trace(0).X And x <= m_trace(m_trace.GetUpperBound(0)).X
+   End Function
 
    Public Sub InactivateGate(ByVal idx As Integer)
       m_gates.InactivateGate(idx)

@@ -146,6 +146,29 @@ Public Class GPCartGridTests
         g.Trace = Pulses(30, 10)
         Near(28, -22, g.MkrPos(0))
         Assert.Equal(New Single() {20, 41}, g.GatePosition(0))
+
+        ' The program gives the grid only the points of its window, as when zoomed to 0..50: what
+        ' lies outside them keeps its place, out of view; what lies inside still snaps.
+        g.MarkerState(0) = Markers.MkrStates.DELTA
+        g.DltaMkrAbsPos(0) = New PointF(90.4, 5)
+        g.MkrOn(1, New PointF(80.4, 5))
+        g.MkrOn(2, New PointF(90.4, 5))
+        g.MarkerState(2) = Markers.MkrStates.DELTA
+        g.DltaMkrAbsPos(2) = New PointF(28.4, 5)
+        g.GatePosition(0) = New Single() {20.3, 60.6}
+        g.GateOn(1, New Single() {70.3, 90.6})
+        g.GridDefinitionTmAmp = New Single() {0, 20, 50, -80}
+        g.Trace = Array.FindAll(Pulses(30, 0), Function(q) q.X <= 50)
+        g.Render()
+        Near(28, -28, g.MkrPos(0))
+        Assert.Equal(90.4F, g.DltaMkrAbsPos(0).X)
+        Assert.Equal(80.4F, g.MkrPos(1).X)
+        Assert.False(g.MarkerIsVisible(1))
+        Assert.Equal(90.4F, g.MkrPos(2).X)
+        Near(28, -28, g.DltaMkrAbsPos(2))
+        Assert.Equal(New Single() {20, 60.6}, g.GatePosition(0))
+        Assert.Equal(New Single() {70.3, 90.6}, g.GatePosition(1))
+        Assert.False(g.GateIsVisible(1))
     End Sub
 
     <Fact>
