@@ -219,9 +219,9 @@ namespace CyveDex.Controls
 		{
 			if(this.Enabled && (this.Capture) && needle.Enabled)
 			{
-				// Moves during a drag pass false; only the release passes true, so the needle's
-				// drag_release setting decides whether the source is written.
-				if(needle.UpdateOnDrag)
+				// Moves during a drag pass false, so a needle without UpdateOnDrag only previews
+				// them; it takes its final value here, on release.
+				if(!needle.UpdateOnDrag)
 				{
 					SetValueFromInput(e.X, e.Y, true);
 				}

@@ -222,8 +222,7 @@ namespace CyveDexControls.Tests
 			Assert.Equal( 0.0, s.Needle.Value );   // only previewed
 			Assert.True( Has( Paint( s ), Color.SteelBlue, X( 60 ) - 4, X( 60 ) + 4 ) );
 			Mouse( s, "OnMouseUp", X( 60 ), 50 );
-			s.Needle.Value = 30;                 // a value set ends the preview
-			Assert.True( Has( Paint( s ), Color.SteelBlue, X( 30 ) - 4, X( 30 ) + 4 ) );
+			Assert.Equal( 60.0, s.Needle.Value, 0 );   // taken on release
 
 			s.Needle.UpdateOnDrag = true;
 			s.Needle.AutoReturn = true;
