@@ -946,7 +946,6 @@ Public Class Trace
       Dim idx As Integer = -1
       Dim i As Integer
       Dim gateByIndexX As Single()
-      Dim gateIdx As Single()
 
       ' An empty array is ignored and the previous data stays.
       If pts.Length = 0 Then Exit Sub
@@ -988,14 +987,10 @@ Public Class Trace
          ' Only a gate that is on is snapped. Each side within the new data's X range moves to the
          ' X of its nearest data point; a side outside it keeps its place.
          If (m_gates.GateState(i) = Gates.GATE_STATES.OFF) Then Continue For
-         gateIdx = New Single(1) {}
-         gateByIndexX = New Single(1) {}
-         gateIdx(0) = Gates.IndexOfClosestX(m_gates.GatePosition(i)(0), Me)
-         gateIdx(1) = Gates.IndexOfClosestX(m_gates.GatePosition(i)(1), Me)
-         gateByIndexX(0) = m_trace(CInt(gateIdx(0))).X
-         gateByIndexX(1) = m_trace(CInt(gateIdx(1))).X
+         gateByIndexX = m_gates.GatePosition(i)
          For side As Integer = 0 To 1
-            If Not WithinX(m_gates.GatePosition(i)(side)) Then gateByIndexX(side) = m_gates.GatePosition(i)(side)
+            If WithinX(gateByIndexX(side)) Then _
+               gateByIndexX(side) = m_trace(Gates.IndexOfClosestX(gateByIndexX(side), Me)).X
          Next side
          m_gates.GatePosition(i) = gateByIndexX
       Next i
