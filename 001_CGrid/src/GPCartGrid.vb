@@ -739,6 +739,7 @@ Public Class GPCartGrid
         ' map it to world
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
         m.TransformPoints(tmp)
+        m.Dispose()
         ' The label test runs first and uses device pixels, so a clickable label that overlaps
         ' the grid raises NotationClick and never GridClick. The grid test uses the mapped
         ' world point.
@@ -783,6 +784,7 @@ Public Class GPCartGrid
             ' map it the device coordinate to world coordinate
             m = DeviceScaling(ClientRectangle, m_grid, m_border)
             m.TransformPoints(tmp)
+            m.Dispose()
 
             ' set the active side of the trace
             m_trace.GateActiveSide(m_trace.ActiveGate) = m_trace.ClosestSide(m_trace.ActiveGate, tmp(0).X)
@@ -819,6 +821,7 @@ Public Class GPCartGrid
         ' map it to world
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
         m.TransformPoints(tmp)
+        m.Dispose()
         ' Unlike the cursor test, GridMouseMove fires only while the mapped point is inside
         ' the grid.
         If (m_grid.PointInGird(tmp(0))) Then
@@ -841,6 +844,7 @@ Public Class GPCartGrid
         ' map it to world
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
         m.TransformPoints(tmp)
+        m.Dispose()
         If (m_grid.PointInGird(tmp(0))) Then
             Dim obj As New GridEventArgs()
             obj.MouseX = e.X
@@ -863,7 +867,12 @@ Public Class GPCartGrid
         ' from the drawing helpers passes to the caller.
         Try
             ' A control 10 px or smaller in either direction gets no grid, notation or trace.
-            If (ClientRectangle.Height <= 10 Or ClientRectangle.Width <= 10) Then Exit Sub
+            If (ClientRectangle.Height <= 10 Or ClientRectangle.Width <= 10) Then
+                br.Dispose()
+                p.Dispose()
+                gridFont.Dispose()
+                Exit Sub
+            End If
             g.ResetTransform()
             ' The notation is laid out and painted with the identity transform, in device
             ' pixels. It must come before the world transform is set below, otherwise the
@@ -872,7 +881,9 @@ Public Class GPCartGrid
             m_notation.PaintNotation(g, gridFont, br)
             ' From here on, drawing is in world units: the grid, the trace and the highlight
             ' all share this mapping.
-            g.Transform = WorldScaling(ClientRectangle, m_grid, m_border)
+            Dim mWorld As Matrix = WorldScaling(ClientRectangle, m_grid, m_border)
+            g.Transform = mWorld
+            mWorld.Dispose()
             MakeHairline(p, g)
             m_grid.DrawGrid(g, p)
 
@@ -885,7 +896,9 @@ Public Class GPCartGrid
                 Dim hlColor = Color.FromArgb(m_highLightOpacity * 255 / 100.0, m_highLightColor)
                 ' This runs after g.Transform is set to the world mapping, so m_highLightRect
                 ' is in world units and moves with the grid when the control is resized.
-                g.FillRectangle(New SolidBrush(hlColor), m_highLightRect)
+                Dim hlBrush As New SolidBrush(hlColor)
+                g.FillRectangle(hlBrush, m_highLightRect)
+                hlBrush.Dispose()
             End If
             ' This returns e.Graphics to the state saved above, so the world transform does
             ' not carry past this handler.
@@ -908,8 +921,10 @@ Public Class GPCartGrid
         pts(0).Y = gridExtent(1)
         pts(1).X = gridExtent(2)
         pts(1).Y = gridExtent(3)
-        g.Transform = WorldScaling(ClientRectangle, m_grid, m_border)
-        g.Transform.TransformPoints(pts)
+        Dim mWorld As Matrix = WorldScaling(ClientRectangle, m_grid, m_border)
+        g.Transform = mWorld
+        mWorld.TransformPoints(pts)
+        mWorld.Dispose()
         ' Assigning a Single to an Integer field rounds to the nearest integer, with ties
         ' going to even: 12.5 becomes 12 and 13.5 becomes 14.
         rect.X = pts(0).X
@@ -955,6 +970,7 @@ Public Class GPCartGrid
         dvcRect(1).X = rect.X + rect.Width
         dvcRect(1).Y = rect.Y + rect.Height
         mDevice.TransformPoints(dvcRect)
+        mDevice.Dispose()
         m_highLightRect.X = dvcRect(0).X
         ' The origin takes the Y of the second mapped corner, and the height is the first Y
         ' minus the second Y. The height comes out positive only when the device-to-world

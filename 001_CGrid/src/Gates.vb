@@ -435,9 +435,9 @@ Public Class Gates
     ''' </summary>
     Private Sub DrawGateNotation(ByVal idx As Integer, ByVal g As System.Drawing.Graphics, ByVal fnt As System.Drawing.Font, ByVal br As System.Drawing.Brush, ByVal grid As GridDefinition)
 
-        ' The world transform is cloned here and restored at the end, so the caller keeps drawing
+        ' The world transform is copied here and restored at the end, so the caller keeps drawing
         ' in grid coordinates after the labels are drawn in pixels.
-        Dim gt As System.Drawing.Drawing2D.Matrix = g.Transform.Clone
+        Dim gt As System.Drawing.Drawing2D.Matrix = g.Transform
 
         ' GRID DEFINITION MEMBERS
         Dim x1, y1, x2, y2 As Single
@@ -460,7 +460,7 @@ Public Class Gates
             ' The gate edges at the grid's y1 bound are converted to device pixels before the
             ' transform is reset. This keeps the text at font size rather than scaled by the grid
             ' matrix.
-            g.Transform.TransformPoints(DevBounds)
+            gt.TransformPoints(DevBounds)
             g.ResetTransform()
             nSize = g.MeasureString(m_gateNotStr(idx), fnt)
             ' Moving the left point back by the text width makes the left label end at the low
@@ -478,7 +478,7 @@ Public Class Gates
             DevBounds(0).Y = y1
             DevBounds(1).X = xHi
             DevBounds(1).Y = y1
-            g.Transform.TransformPoints(DevBounds)
+            gt.TransformPoints(DevBounds)
             g.ResetTransform()
             nSize = g.MeasureString(NO_NOTATION_TXT, fnt)
             DevBounds(0).X -= nSize.Width
@@ -486,6 +486,7 @@ Public Class Gates
             g.DrawString(NO_NOTATION_TXT, fnt, br, DevBounds(1))
             g.Transform = gt
         End If
+        gt.Dispose()
     End Sub
 
     ''' <summary>
@@ -515,6 +516,7 @@ Public Class Gates
         End Select
         g.DrawLine(gpen, xLo, y1, xLo, y2)
         g.DrawLine(gpen, xHi, y1, xHi, y2)
+        gpen.Dispose()
         ' The notation is drawn after the lines so that the text lies on top of them.
         DrawGateNotation(idx, g, fnt, br, grid)
     End Sub
@@ -535,6 +537,7 @@ Public Class Gates
         Dim xpos(1) As Single
         Dim xposA, xposB As Single
 
+        If Not ValidGateIndex(idx) Then Exit Sub
         style = CType(IIf(m_gates(idx).GateActv, FontStyle.Underline, FontStyle.Regular), FontStyle)
 
         ' The base size is never below 6 points, so the smallest font, VERY_SMALL when inactive,

@@ -508,20 +508,20 @@ Public Class Markers
     (ByVal mkrIdx As Integer, ByVal g As Graphics, ByVal fnt As Font, _
      ByVal br As Brush, ByVal xUnit As Single, ByVal yUnit As Single, _
      ByVal YUnitsTall As Single)
-    Dim tMatrix As Drawing2D.Matrix = g.Transform.Clone
+    Dim tMatrix As Drawing2D.Matrix = g.Transform
     Dim Pts(0) As PointF
     ' The anchor is half an xUnit left of the marker and YUnitsTall yUnits away along Y. It is
     ' then converted from world coordinates to device pixels.
     Pts(0).X = (MkrPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = MkrPos(mkrIdx).Y + YUnitsTall * yUnit
-    g.Transform.TransformPoints(Pts)
+    tMatrix.TransformPoints(Pts)
     ' With the transform reset, the text is drawn in device pixels, so the plot transform does not
-    ' scale or flip the font. The saved clone restores the transform afterwards.
+    ' scale or flip the font. The saved copy restores the transform afterwards.
     g.ResetTransform()
     ' Moving up by the text height puts the bottom of the text on the anchor instead of its top.
     Pts(0).Y -= g.MeasureString((mkrIdx + 1).ToString, fnt).ToPointF.Y
     g.DrawString((mkrIdx + 1).ToString, fnt, br, Pts(0))
-    g.Transform = tMatrix.Clone
+    g.Transform = tMatrix
     tMatrix.Dispose()
   End Sub
 
@@ -533,15 +533,15 @@ Public Class Markers
      ByVal br As Brush, ByVal xUnit As Single, ByVal yUnit As Single, _
      ByVal YUnitsTall As Single)
     ' Draws "*" at the same anchor as the normal marker number, on top of it.
-    Dim tMatrix As Drawing2D.Matrix = g.Transform.Clone
+    Dim tMatrix As Drawing2D.Matrix = g.Transform
     Dim Pts(0) As PointF
     Pts(0).X = (MkrPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = MkrPos(mkrIdx).Y + YUnitsTall * yUnit
-    g.Transform.TransformPoints(Pts)
+    tMatrix.TransformPoints(Pts)
     g.ResetTransform()
     Pts(0).Y -= g.MeasureString("*", fnt).ToPointF.Y
     g.DrawString("*", fnt, br, Pts(0))
-    g.Transform = tMatrix.Clone
+    g.Transform = tMatrix
     tMatrix.Dispose()
   End Sub
 
@@ -554,14 +554,14 @@ Public Class Markers
      ByVal YUnitsTall As Single)
     ' The delta label is offset by YUnitsTall yUnits in the opposite Y direction from the normal
     ' label. Its top, not its bottom, sits on the anchor.
-    Dim tMatrix As Drawing2D.Matrix = g.Transform.Clone
+    Dim tMatrix As Drawing2D.Matrix = g.Transform
     Dim Pts(0) As PointF
     Pts(0).X = (DeltaAbsPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = DeltaAbsPos(mkrIdx).Y - YUnitsTall * yUnit
-    g.Transform.TransformPoints(Pts)
+    tMatrix.TransformPoints(Pts)
     g.ResetTransform()
     g.DrawString((mkrIdx + 1).ToString, fnt, br, Pts(0))
-    g.Transform = tMatrix.Clone
+    g.Transform = tMatrix
     tMatrix.Dispose()
   End Sub
 
@@ -574,14 +574,14 @@ Public Class Markers
      ByVal br As Brush, ByVal xUnit As Single, ByVal yUnit As Single, _
      ByVal YUnitsTall As Single)
     ' Draws "*" at the same anchor as the delta marker number.
-    Dim tMatrix As Drawing2D.Matrix = g.Transform.Clone
+    Dim tMatrix As Drawing2D.Matrix = g.Transform
     Dim Pts(0) As PointF
     Pts(0).X = (DeltaAbsPos(mkrIdx).X - xUnit / 2)
     Pts(0).Y = DeltaAbsPos(mkrIdx).Y - YUnitsTall * yUnit
-    g.Transform.TransformPoints(Pts)
+    tMatrix.TransformPoints(Pts)
     g.ResetTransform()
     g.DrawString("*", fnt, br, Pts(0))
-    g.Transform = tMatrix.Clone
+    g.Transform = tMatrix
     tMatrix.Dispose()
   End Sub
 

@@ -876,6 +876,8 @@ Public Class Trace
          Catch exc As Exception
             If Not p Is Nothing Then p.Dispose()
          End Try
+      Else
+         p.Dispose()
       End If
    End Sub
 

@@ -264,6 +264,13 @@ Public Class GPCartGridTests
     End Sub
 
     <Fact>
+    Public Sub AGateIndexPastTheLastDrawsNothing()
+        Using bmp As New Bitmap(10, 10), gr As Graphics = Graphics.FromImage(bmp)
+            Call New Gates().PaintGate(5, New Trace(Pulses(30, 0)), gr, New GridDefinition())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AMousePressPicksTheNearerSideOfTheActiveGate()
         Dim g As New TestGrid()
         g.Trace = Pulses(30, 0)
@@ -314,6 +321,16 @@ Public Class GPCartGridTests
         g.Mouse("move", 5, 5)
         g.Mouse("up", 25, 285)
         Assert.Equal(New String() {"N01", "C50,50", "M", "U"}, got)
+    End Sub
+
+    <Fact>
+    Public Sub ANotationRegionWithANegativeSizeKeepsItsArea()
+        Dim c As New NotationCell()
+        c.RegionRect = New RectangleF(50, 40, -30, -20)
+        Assert.Equal(New RectangleF(20, 20, 30, 20), c.RegionRect)
+        c.RegionSize = New SizeF(-10, -5)
+        Assert.Equal(New RectangleF(10, 15, 10, 5), c.RegionRect)
+        Assert.True(c.PointInRect(New PointF(12, 17)))
     End Sub
 
     <Fact>
