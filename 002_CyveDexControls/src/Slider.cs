@@ -145,9 +145,8 @@ namespace CyveDex.Controls
 		}
 		public void ResetNeedle()
 		{
-			// The new needle gets no PropertyChanged or ObjectSearch handlers, unlike needles set
-			// through the constructor or the Needle property.
-			needle = new SliderNeedle();
+			// Set through the Needle property, so the handlers move from the old needle to the new.
+			Needle = new SliderNeedle();
 		}
 
 		[Description("Gets or sets whether the Slider gets its ToolTip, Minimum and Maximum from the Source of its Needle"), 

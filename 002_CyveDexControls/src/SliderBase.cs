@@ -141,9 +141,12 @@ namespace CyveDex.Controls
 		/// </summary>
 		public void ResetScale( ) 
 		{
-			// The new Scale has no PropertyChanged or ObjectSearch handlers attached, unlike the
-			// one made in the constructor.
+			// The handlers move from the old Scale to the new one, as the constructor attached them.
+			scale.PropertyChanged   -= propertyHdlr;
+			scale.ObjectSearch      -= searchHdlr;
 			scale = new Scale( );
+			scale.PropertyChanged   += propertyHdlr;
+			scale.ObjectSearch      += searchHdlr;
 		}
 
 

@@ -165,7 +165,7 @@ namespace CyveDex.Controls
 
 		public void ResetNeedles ()
 		{
-			needles = new SliderNeedleCollection();
+			Needles = new SliderNeedleCollection();
 		}
 
 		/// <description>

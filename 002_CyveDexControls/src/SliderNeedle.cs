@@ -710,7 +710,11 @@ namespace CyveDex.Controls
 				int thresholdCount = thresholds.Count;
 
 				// If there are no thresholds, do nothing
-				if (thresholdCount == 0) return;
+				if (thresholdCount == 0)
+				{
+					brFill.Dispose();
+					return;
+				}
 
 				float start = (float) this.fillStart;
 				float finish = (float) this.fillFinish;
@@ -740,12 +744,13 @@ namespace CyveDex.Controls
 					barRect.Height = (int) (drawRect.Height * (finish - start));
 				}
 
-				// Non centred sliders fill from the minimum.
+				// Non centred sliders fill from the minimum; CentrePoint itself is kept.
+				double fillOrigin = centrePoint;
 				if (!centred)
-					centrePoint = this.minimum;
+					fillOrigin = this.minimum;
 
 				// The fraction from which the fill starts
-				lastThresholdVal = objScale.ValueToFraction((float)centrePoint);
+				lastThresholdVal = objScale.ValueToFraction((float)fillOrigin);
 
 				// If this is not a central Needle, then the fill always starts from the
 				// scale minimum
@@ -830,14 +835,14 @@ namespace CyveDex.Controls
 				else
 				{
 					// This is the mirror case for values below the origin, scanning thresholds
-					// downward. This first scan does not check Enabled.
+					// downward and skipping disabled ones.
 					int j;
 					float nextVal = lastThresholdVal;
 					nextThresholdVal = (float) currentValue;
 					for (j = thresholdCount - 1; j >= 0; j--)
 					{
 						nextVal = objScale.ValueToFraction((float)thresholds[j].Value);
-						if (nextVal < lastThresholdVal)
+						if (thresholds[j].Enabled && nextVal < lastThresholdVal)
 						{
 							break;
 						}
@@ -903,7 +908,11 @@ namespace CyveDex.Controls
 				int thresholdCount = thresholds.Count;
 
 				// If there are no thresholds, do nothing
-				if (thresholdCount == 0) return;
+				if (thresholdCount == 0)
+				{
+					brFill.Dispose();
+					return;
+				}
 
 				float start = (float) this.fillStart;
 				float finish = (float) this.fillFinish;
@@ -930,12 +939,13 @@ namespace CyveDex.Controls
 					barRect.Height = (int) (drawRect.Height * (finish - start));
 				}
 
-				// Non centred sliders fill from the minimum.
+				// Non centred sliders fill from the minimum; CentrePoint itself is kept.
+				double fillOrigin = centrePoint;
 				if (!centred)
-					centrePoint = this.minimum;
+					fillOrigin = this.minimum;
 
 				// The fraction from which the fill starts
-				float centreVal = objScale.ValueToFraction((float)centrePoint);
+				float centreVal = objScale.ValueToFraction((float)fillOrigin);
 
 				// And the first Threshold that has influence on this Gauge
 				float thresholdVal = objScale.ValueToFraction((float)thresholds[0].Value);

@@ -212,6 +212,49 @@ namespace CyveDexControls.Tests
 			Assert.True( Has( Paint( s ), Color.Lime, X( 50 ), X( 50 ) ) );
 		}
 
+		[Theory]
+		[InlineData( FillStyles.Hard )]
+		[InlineData( FillStyles.Banded )]
+		public void FillFromTheMinimumKeepsTheCentrePoint( FillStyles style )
+		{
+			Slider s = Make<Slider>( Orientation.Horizontal );
+			s.Scale.Thresholds.Add( new Threshold { Value = 70, MarkColor = Color.Red } );
+			s.Needle.FillEnabled = true;
+			s.Needle.FillStyle = style;
+			s.Needle.CentrePoint = 50;
+			s.Needle.Centred = false;
+			Paint( s ).Dispose( );
+			s.Needle.Centred = true;
+			Assert.Equal( 50.0, s.Needle.CentrePoint );
+		}
+
+		[Fact]
+		public void ResetPartsStayHookedToTheControl( )
+		{
+			Slider s = Make<Slider>( Orientation.Vertical );
+			Bind( s, "power", -30, 20 );
+			SliderNeedle old = s.Needle;
+			s.ResetNeedle( );
+			old.Source = "power";
+			Assert.Null( old.SourceChannel );   // the old needle is let go
+			s.Needle.Source = "power";
+			Assert.Equal( -30.0, s.Scale.Minimum );
+
+			SliderMultiNeedle m = Make<SliderMultiNeedle>( Orientation.Horizontal );
+			Bind( m, "power", -30, 20 );
+			m.ResetNeedles( );
+			m.Needles[0].Source = "power";
+			Assert.Equal( 20.0, m.Scale.Maximum );
+
+			// A change to the new scale asks for a repaint
+			int invalidated = 0;
+			s.CreateControl( );
+			s.Invalidated += ( sender, e ) => invalidated++;
+			s.ResetScale( );
+			s.Scale.Maximum = 50;
+			Assert.True( invalidated > 0 );
+		}
+
 		[Fact]
 		public void UpdateOnDragAndAutoReturn( )
 		{
