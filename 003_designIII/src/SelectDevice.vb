@@ -23,6 +23,7 @@ Public Class SelectDevice
             SelectedDeviceAddress = -1
             DialogResult = DialogResult.Cancel
             Me.Close()
+            Exit Sub
         End If
         DialogResult = DialogResult.OK
         Me.Close()

@@ -456,12 +456,6 @@ Partial Public Class frmMain
         Next
     End Sub
 
-    Private Sub ClearMnuGateNText()
-        For Each btn As ToolStripButton In New ToolStripButton() {mnuGateA, mnuGateB, mnuGateC, mnuGateD, mnuGateE}
-            btn.Text = btn.Tag.ToString
-        Next
-    End Sub
-
     ''' <summary>
     ''' The marker (1 to 5) whose button carries ACTIVE_MKR_IND, or INVALID_MKR_IDX.
     ''' </summary>

@@ -197,27 +197,30 @@ Partial Public Class frmMain
         printBMP = CaptureControl(grid)
 
         PD = New System.Drawing.Printing.PrintDocument
-        PSD.PageSettings = PD.DefaultPageSettings
-        PSD.PageSettings.Landscape = True
+        Try
+            PSD.PageSettings = PD.DefaultPageSettings
+            PSD.PageSettings.Landscape = True
 
-        If PSD.ShowDialog() = DialogResult.OK Then
-            PPD = New PrintPreviewDialog
-            PPD.Document = PD
-            PPD.ShowDialog()
-        End If
-        PD.Dispose()
+            If PSD.ShowDialog() = DialogResult.OK Then
+                PPD = New PrintPreviewDialog
+                PPD.Document = PD
+                PPD.ShowDialog()
+            End If
+        Finally
+            PD.Dispose()
 
-        If mnuUsePrintColors.Checked Then
-            grid.BackColor = savBCKR
-            grid.TraceColor = savTraceColor
-            grid.GridColor = savGridColor
-            grid.NotationColor = fontColor
-        End If
+            If mnuUsePrintColors.Checked Then
+                grid.BackColor = savBCKR
+                grid.TraceColor = savTraceColor
+                grid.GridColor = savGridColor
+                grid.NotationColor = fontColor
+            End If
 
-        If m_hasMeasMutex Then
-            gblSysMeasMtx.ReleaseMutex()
-        End If
-        m_hasMeasMutex = False
+            If m_hasMeasMutex Then
+                gblSysMeasMtx.ReleaseMutex()
+            End If
+            m_hasMeasMutex = False
+        End Try
     End Sub
 
     ''' <summary>

@@ -30,6 +30,7 @@ Partial Public Class frmMain
         Dim setSystemSweepTime As Boolean
 
         If HaveMutex Then ' Handle the measurement only if I have opened the system message mutex so as to block all other threads from managing the measurement control code
+            Try
 
             ShowTriggerError = False
             Repeating = True
@@ -889,6 +890,11 @@ Partial Public Class frmMain
 
             ' Released on the same UI thread that acquired the mutex at the top of the tick.
             gblSysMeasMtx.ReleaseMutex()    ' Give up the system mutex
+            Catch
+                ' An exception anywhere in the tick gives the mutex back before it goes on.
+                gblSysMeasMtx.ReleaseMutex()
+                Throw
+            End Try
         End If
 
     End Sub

@@ -64,7 +64,7 @@ Partial Public Class frmMain
         gridPanorama.NotationText(4, 2) = (Math.Round((gridPanorama.GridDefinitionTmAmp(2) - gridPanorama.GridDefinitionTmAmp(0)) / gridPanorama.HorizontalDivisions * 1, 3)).ToString
         gridPanorama.NotationSuffix(4, 2) = " usec/Div"
 
-        gridMeasure.NotationVisibility(2, 4) = (gridMeasure.HorizontalDivisions > 1)
+        gridMeasure.NotationVisibility(2, 4) = (gridMeasure.VerticalDivisions > 1)
         gridMeasure.NotationPrefix(2, 4) = " "
         gridMeasure.NotationSuffix(2, 4) = " dB/Div"
         gridMeasure.NotationText(4, 1) = (Math.Round((gridMeasure.GridDefinitionTmAmp(0) * 1), 3)).ToString
@@ -369,13 +369,13 @@ Partial Public Class frmMain
 
             If gridPanorama.HighlightIsOn Then
                 rectHighlight = gridPanorama.HighlightedRectTmAmp
-                rectGrid = New RectangleF(gridPanorama.GridDefinitionTmAmp(0), gridPanorama.GridDefinitionTmAmp(1), gridPanorama.GridDefinitionTmAmp(2), gridPanorama.GridDefinitionTmAmp(3))
+                rectGrid = RectangleF.FromLTRB(gridPanorama.GridDefinitionTmAmp(0), gridPanorama.GridDefinitionTmAmp(1), gridPanorama.GridDefinitionTmAmp(2), gridPanorama.GridDefinitionTmAmp(3))
                 rect = gridPanorama.GridDisplayCoordinatesPxl
 
-                ' Maps highlight time to pixels using rectGrid.Width, which holds
-                ' GridDefinitionTmAmp(2). Example: grid 0 to 200, 400 px starting at 50, highlight
-                ' at 50 and 20 wide gives X = 150, Width = 40.
-                rectHighlightDisplayCoord.X = CInt(rect.Left + rectHighlight.Left / rectGrid.Width * rect.Width)
+                ' Maps highlight time to pixels using rectGrid.Width, the time span from
+                ' GridDefinitionTmAmp(0) to (2). Example: grid 0 to 200, 400 px starting at 50,
+                ' highlight at 50 and 20 wide gives X = 150, Width = 40.
+                rectHighlightDisplayCoord.X = CInt(rect.Left + (rectHighlight.Left - rectGrid.Left) / rectGrid.Width * rect.Width)
                 rectHighlightDisplayCoord.Width = CInt(rectHighlight.Width / rectGrid.Width * rect.Width)
                 rectHighlightDisplayCoord.Y = rect.Y
                 rectHighlightDisplayCoord.Height = rect.Height
@@ -412,7 +412,9 @@ Partial Public Class frmMain
                         subTraceStop = pts.GetUpperBound(0)
                         subTraceStart = pts.GetUpperBound(0) - 10
                     Else
-                        subTraceStart = subTraceStop - 10
+                        ' A stop within ten points of the start takes the first ten points.
+                        subTraceStart = Math.Max(subTraceStop - 10, 0)
+                        subTraceStop = subTraceStart + 10
                     End If
                 End If
                 ' Stop is clamped after the minimum-window step, so it can never point past the
@@ -425,13 +427,13 @@ Partial Public Class frmMain
                 gridPanorama.NotationSuffix(2, 4) = " dB/Div"
                 gridPanorama.NotationText(4, 1) = (Math.Round((gridPanorama.GridDefinitionTmAmp(0) * 1), 3)).ToString
                 gridPanorama.NotationSuffix(4, 1) = " usec"
-                gridMeasure.NotationText(4, 3) = (Math.Round((gridPanorama.GridDefinitionTmAmp(2) * 1), 3)).ToString
+                gridPanorama.NotationText(4, 3) = (Math.Round((gridPanorama.GridDefinitionTmAmp(2) * 1), 3)).ToString
                 gridPanorama.NotationSuffix(4, 3) = " usec"
                 gridPanorama.NotationVisibility(4, 2) = (gridPanorama.HorizontalDivisions > 1)
                 gridPanorama.NotationText(4, 2) = (Math.Round((gridPanorama.GridDefinitionTmAmp(2) - gridPanorama.GridDefinitionTmAmp(0)) / gridPanorama.HorizontalDivisions * 1, 3)).ToString
                 gridPanorama.NotationSuffix(4, 2) = " usec/Div"
 
-                gridMeasure.NotationVisibility(2, 4) = (gridMeasure.HorizontalDivisions > 1)
+                gridMeasure.NotationVisibility(2, 4) = (gridMeasure.VerticalDivisions > 1)
                 gridMeasure.NotationPrefix(2, 4) = " "
                 gridMeasure.NotationSuffix(2, 4) = " dB/Div"
                 gridMeasure.NotationText(4, 1) = (Math.Round((gridMeasure.GridDefinitionTmAmp(0) * 1), 3)).ToString

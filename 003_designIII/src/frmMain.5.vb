@@ -50,7 +50,8 @@ Partial Public Class frmMain
         Dim X_pos As Double
         Dim Y_pos As Double
 
-        If smt + newSpan * dwnSpanPct * 0.5 > subTraceStop Then smt = CType(subTraceStop - newSpan * dwnSpanPct * 0.5, Long)
+        ' A window that would run past the last sample is centred just far enough in.
+        If smt + newSpan * 0.5 > UBound(pts) Then smt = CType(UBound(pts) - newSpan * 0.5, Long)
 
         ' Centres the window on smt. With 1000 points, 10 percent and smt 500, this gives 450.05,
         ' stored as 450, and stop becomes 550.
@@ -218,7 +219,7 @@ Partial Public Class frmMain
     Private Sub InactivateMarker(ByVal idx As Long)
 
         Dim btn As ToolStripDropDownButton
-        ClearMnuGateNText()
+        ClearMnuMkrNText()
         Select Case idx
             Case 1
                 btn = mnuMkr1
@@ -732,7 +733,7 @@ Partial Public Class frmMain
         gridPanorama.NotationText(4, 2) = (System.Math.Round((CType(gridPanorama.GridDefinitionTmAmp(2) - gridPanorama.GridDefinitionTmAmp(0), Double) / (gridPanorama.HorizontalDivisions) * 1.0F), 3)).ToString()
         gridPanorama.NotationSuffix(4, 2) = " usec/Div"
 
-        gridMeasure.NotationVisibility(2, 4) = (gridMeasure.HorizontalDivisions > 1)
+        gridMeasure.NotationVisibility(2, 4) = (gridMeasure.VerticalDivisions > 1)
         gridMeasure.NotationPrefix(2, 4) = " "
         gridMeasure.NotationSuffix(2, 4) = " dB/Div"
         gridMeasure.NotationText(4, 1) = (System.Math.Round(CType(gridMeasure.GridDefinitionTmAmp(0) * 1.0F, Double), 3)).ToString()

@@ -218,19 +218,23 @@ Partial Public Class frmMain
 
         End If
 
+        Try
         dlgSTR.ShowDialog()
 
         If dlgSTR.DialogResult = System.Windows.Forms.DialogResult.OK Then
             WriteCurrentStateToReg(dlgSTR.Register)
             WriteAllStates()
         End If
+        Finally
+        dlgSTR.Dispose()
 
         ' Release only what was acquired, then clear the flag in every case so the next caller
-        ' tries to acquire again.
+        ' tries to acquire again, also after a failed write.
         If (m_hasMeasMutex = True) Then
             gblSysMeasMtx.ReleaseMutex()
         End If
         m_hasMeasMutex = False
+        End Try
 
     End Sub
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
@@ -451,7 +455,7 @@ Partial Public Class frmMain
         Dim dlgResp As New dlgResponse()
 
         tmrMeas.Enabled = False 'Stop the acquisition timer
-        tmrSingleSweep.Enabled = CBool(IIf(tmrMeas.Enabled = True, False, True))
+        tmrSingleSweep.Enabled = False
         rwlStateOut.AcquireWriterLock(2000)
         ' The writer lock is taken before the mutex, and further down it is released before
         ' the mutex.
@@ -492,6 +496,7 @@ Partial Public Class frmMain
         End If
         m_hasMeasMutex = False
         tmrMeas.Enabled = contSweep
+        tmrSingleSweep.Enabled = Not contSweep
     End Sub
 
 

@@ -380,7 +380,7 @@ Partial Public Class frmMain
         gridPanorama.NotationColor = Color.FromArgb(127, 127, 0)
         CdfDisplay1.FontColor = Color.FromArgb(127, 127, 0)
 
-        gridMeasure.GridColor = Color.FromArgb(60, 63, 0)
+        gridMeasure.GridColor = Color.FromArgb(63, 63, 0)
         gridPanorama.GridColor = Color.FromArgb(63, 63, 0)
         CdfDisplay1.GridColor = Color.FromArgb(63, 63, 0)
         gridPanorama.HighlightColor = Color.FromArgb(185, 185, 0)

@@ -22,6 +22,7 @@ Partial Public Class frmMain
         Static m_updateInProgress As Boolean = False
 
         If m_stateGotByMe Then
+            Try
 
             m_updateInProgress = True
 
@@ -67,13 +68,16 @@ Partial Public Class frmMain
 
             'get the trace
             If traceBins(m_copyOfStateIn.SwpTimeIdx) <> UBound(pts) Then
-                ' ReDim without Preserve makes a new zeroed array, so X values held before the
-                ' resize are not kept.
+                ' ReDim without Preserve makes a new zeroed array, so the points are given the
+                ' time axis of the trace they now hold, as SetSweepTime does.
                 ReDim pts(UBound(m_copyOfStateIn.tr))
+                For i As Integer = 0 To UBound(pts)
+                    pts(i).X = CSng(i * m_copyOfStateIn.SwpTime / UBound(pts))
+                Next
             End If
             Dim L1 As Integer = UBound(pts)
             Dim L2 As Integer = UBound(m_copyOfStateIn.tr)
-            ' Only Y is written here, and each point keeps the X already held in pts. The loop
+            ' Only Y is written here, and each point keeps its X. The loop
             ' runs over pts, so pts and tr must have the same upper bound after the resize above.
             For j As Long = LBound(pts) To UBound(pts)
                 Dim ix As Long = j
@@ -531,6 +535,13 @@ Partial Public Class frmMain
 
             gblSysMeasMtx.ReleaseMutex()
 
+            Catch
+                ' An exception anywhere in the tick gives the tree's layout and the mutex back
+                ' before it goes on.
+                tvResults.ResumeLayout()
+                gblSysMeasMtx.ReleaseMutex()
+                Throw
+            End Try
         End If
 
     End Sub

@@ -202,10 +202,12 @@ Partial Public Class frmMain
         'resize the font
         CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 10.0!)
 
-        'capture an image of CdfDisplay
+        'capture an image of CdfDisplay, drawn anew in the print font and colors
+        CdfDisplay1.Refresh()
         printBMP = CaptureControl(CdfDisplay1)
 
         PD = New System.Drawing.Printing.PrintDocument
+        Try
 
         Dim PSD As New PageSetupDialog
         Dim PPD As PrintPreviewDialog
@@ -219,9 +221,11 @@ Partial Public Class frmMain
             PPD.Document = PD
             PPD.ShowDialog()
         End If
+        Finally
 
         ' The preview dialog is modal, so any printing has finished by the time the document is
-        ' disposed. A cancelled page setup prints nothing.
+        ' disposed. A cancelled page setup prints nothing, and a failed one still restores the
+        ' display and gives the mutex back.
         PD.Dispose()
         ' Only name and size are restored, so the style comes back as Regular.
         CdfDisplay1.Font = New Font(savFN, savFS)
@@ -242,6 +246,7 @@ Partial Public Class frmMain
             gblSysMeasMtx.ReleaseMutex()
         End If
         m_hasMeasMutex = False
+        End Try
     End Sub
 #End Region
 

@@ -175,9 +175,11 @@ Public Class MarkerPanZoomTests
                       Assert.InRange(w(1) - w(0), 10 * dt - dt / 2, 20 * dt)
                       Assert.InRange(w(0), 0, span)
 
-                      ' The 30 % span preset of the toolbar, then the pan button held down and let go.
+                      ' The 30 % span preset of the toolbar, about the same centre, then the pan
+                      ' button held down and let go.
                       f.ToolStripMenuItem36.PerformClick()
                       Assert.Equal(span * 0.3F, Window()(1) - Window()(0), 2 * dt)
+                      Assert.Equal(w(0) + w(1), Window()(0) + Window()(1), 4 * dt)
                       For i As Integer = 1 To 20
                           Mouse(f.btnPanRight, "OnMouseDown", 1, 1)
                           Mouse(f.btnPanRight, "OnMouseUp", 1, 1)

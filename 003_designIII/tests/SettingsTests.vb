@@ -132,6 +132,8 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub SingleSweepMakesExactlyOneNewTrace()
+        Dim idx As Integer = fx.UI(Function() f.cboSwpTime.SelectedIndex)
+
         ' The recall of the start state ends after a few sweeps and restarts the continuous timer.
         Assert.True(fx.WaitFor(Function() f.stateIn.Stamp > 8, 10000))
         Try
@@ -150,8 +152,16 @@ Public Class SettingsTests
             Assert.Equal(stamp + 1, fx.UI(Function() f.stateIn.Stamp))
             ' The new trace is the one shown.
             Assert.True(fx.WaitFor(Function() f.gridPanorama.Trace(5000).Y = CSng(f.stateIn.tr(5000)), 3000))
+
+            ' A new sweep time before the next sweep leaves that trace on its own time axis.
+            fx.UI(Sub() f.st100usec.PerformClick())
+            System.Threading.Thread.Sleep(1000)
+            Assert.Equal(CSng(f.stateIn.SwpTime), fx.UI(Function() f.gridPanorama.Trace(UBound(f.gridPanorama.Trace)).X))
         Finally
-            fx.UI(Sub() f.mnuTrgModeCont.PerformClick())
+            fx.UI(Sub()
+                      f.SweepTimeToolStripMenuItem.DropDownItems(idx).PerformClick()
+                      f.mnuTrgModeCont.PerformClick()
+                  End Sub)
         End Try
         Assert.True(fx.WaitFor(Function() f.stateIn.Stamp > 2, 3000))
     End Sub

@@ -103,6 +103,21 @@ Public Class StateDisplayTests
     End Sub
 
     <Fact>
+    Public Sub ResponseDialogTurnsTheCorrectionOnAndOffAndMeasurementGoesOn()
+        Try
+            Answer(Of dlgResponse)(Sub(d) d.ResponseEnabled = True, f.mnuResponse)
+            fx.UI(Sub()
+                      Assert.True(f.stateOut.ResponseEnabled)
+                      Assert.EndsWith("On", f.mnuResponse.Text)
+                      Assert.True(f.tmrMeas.Enabled And Not f.tmrSingleSweep.Enabled)
+                  End Sub)
+        Finally
+            Answer(Of dlgResponse)(Sub(d) d.ResponseEnabled = False, f.mnuResponse)
+        End Try
+        fx.UI(Sub() Assert.False(f.stateOut.ResponseEnabled))
+    End Sub
+
+    <Fact>
     Public Sub NamedStateFileRoundTrips()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "designIII named state.ini")
 
