@@ -55,7 +55,9 @@ Module Gbl
     ' The pens of width -1 are meant one device pixel wide whatever the world scaling; a pen
     ' transform that undoes the scaling keeps them so where the graphics library widens them.
     Public Sub MakeHairline(ByVal p As System.Drawing.Pen, ByVal g As System.Drawing.Graphics)
-        Dim el() As Single = g.Transform.Elements
+        Dim t As System.Drawing.Drawing2D.Matrix = g.Transform
+        Dim el() As Single = t.Elements
+        t.Dispose()
         p.Width = 1
         p.ResetTransform()
         If el(0) <> 0 And el(3) <> 0 Then p.ScaleTransform(1 / Math.Abs(el(0)), 1 / Math.Abs(el(3)))
