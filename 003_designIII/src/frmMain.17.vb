@@ -174,8 +174,6 @@ Partial Public Class frmMain
         Dim savTraceColor As Color = grid.TraceColor
         Dim savGridColor As Color = grid.GridColor
         Dim fontColor As Color = grid.NotationColor
-        Dim PSD As New PageSetupDialog
-        Dim PPD As PrintPreviewDialog
 
         If Not grid.Visible Then
             dock.Selected = True
@@ -196,6 +194,32 @@ Partial Public Class frmMain
 
         printBMP = CaptureControl(grid)
 
+        Try
+            PreviewPrintBMP()
+        Finally
+            If mnuUsePrintColors.Checked Then
+                grid.BackColor = savBCKR
+                grid.TraceColor = savTraceColor
+                grid.GridColor = savGridColor
+                grid.NotationColor = fontColor
+            End If
+
+            If m_hasMeasMutex Then
+                gblSysMeasMtx.ReleaseMutex()
+            End If
+            m_hasMeasMutex = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Page setup, in landscape, then the print preview of PD, which prints printBMP. A cancelled
+    ''' page setup prints nothing. The preview dialog is modal, so any printing has finished by the
+    ''' time the document is disposed.
+    ''' </summary>
+    Private Sub PreviewPrintBMP()
+        Dim PSD As New PageSetupDialog
+        Dim PPD As PrintPreviewDialog
+
         PD = New System.Drawing.Printing.PrintDocument
         Try
             PSD.PageSettings = PD.DefaultPageSettings
@@ -208,18 +232,6 @@ Partial Public Class frmMain
             End If
         Finally
             PD.Dispose()
-
-            If mnuUsePrintColors.Checked Then
-                grid.BackColor = savBCKR
-                grid.TraceColor = savTraceColor
-                grid.GridColor = savGridColor
-                grid.NotationColor = fontColor
-            End If
-
-            If m_hasMeasMutex Then
-                gblSysMeasMtx.ReleaseMutex()
-            End If
-            m_hasMeasMutex = False
         End Try
     End Sub
 

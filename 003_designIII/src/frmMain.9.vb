@@ -206,27 +206,10 @@ Partial Public Class frmMain
         CdfDisplay1.Refresh()
         printBMP = CaptureControl(CdfDisplay1)
 
-        PD = New System.Drawing.Printing.PrintDocument
         Try
-
-        Dim PSD As New PageSetupDialog
-        Dim PPD As PrintPreviewDialog
-
-        PSD.PageSettings = PD.DefaultPageSettings
-        PSD.PageSettings.Landscape = True
-
-        If PSD.ShowDialog() = DialogResult.OK Then
-
-            PPD = New PrintPreviewDialog
-            PPD.Document = PD
-            PPD.ShowDialog()
-        End If
+        PreviewPrintBMP()
         Finally
-
-        ' The preview dialog is modal, so any printing has finished by the time the document is
-        ' disposed. A cancelled page setup prints nothing, and a failed one still restores the
-        ' display and gives the mutex back.
-        PD.Dispose()
+        ' A failed page setup or preview still restores the display and gives the mutex back.
         ' Only name and size are restored, so the style comes back as Regular.
         CdfDisplay1.Font = New Font(savFN, savFS)
 
