@@ -46,27 +46,27 @@ namespace CyveDex.Controls
 			{
 				// The designer needs an InstanceDescriptor to write code that rebuilds the
 				// collection. The lookup must match the SliderNeedle[] constructor exactly, or
-				// constructrInfo is null.
+				// constructorInfo is null.
 				if ( destinationType == typeof( InstanceDescriptor ) )
 				{
 					SliderNeedleCollection		serCollection;
-					SliderNeedle[]				indis;
-					ConstructorInfo				constructrInfo;
-					int							iIndi;
+					SliderNeedle[]				needles;
+					ConstructorInfo				constructorInfo;
+					int							iNeedle;
 
 
 					serCollection = (SliderNeedleCollection) value;
 
 					// Put variables into form for constructor
-					indis = new SliderNeedle[ serCollection.Count ];
-					constructrInfo = typeof(SliderNeedleCollection).GetConstructor( new Type[] { typeof(SliderNeedle[]) } );
+					needles = new SliderNeedle[ serCollection.Count ];
+					constructorInfo = typeof(SliderNeedleCollection).GetConstructor( new Type[] { typeof(SliderNeedle[]) } );
 
-					for ( iIndi = 0; iIndi < serCollection.Count; iIndi++ )
+					for ( iNeedle = 0; iNeedle < serCollection.Count; iNeedle++ )
 					{
-						indis[iIndi]		= serCollection[iIndi];
+						needles[iNeedle]		= serCollection[iNeedle];
 					}
 
-					return( new InstanceDescriptor( constructrInfo, new object[] { indis } ) );
+					return( new InstanceDescriptor( constructorInfo, new object[] { needles } ) );
 				}
 
 				return base.ConvertTo(context, culture, value, destinationType);
@@ -87,7 +87,7 @@ namespace CyveDex.Controls
 			{
 				// Assigning the same instance is skipped, so the list gets no change notification
 				// for it.
-				if ( (object)value != List[Index] )
+				if ( value != List[Index] )
 				{
 					List[Index] = value;
 				}
@@ -126,9 +126,9 @@ namespace CyveDex.Controls
 		/// <param name="Offset">Offset from the control's border as a fraction of the control's dimension</param>
 		public void Draw(System.Drawing.Graphics g, Rectangle DrawRect, Scale Scale, ScaleOrientations Orientation, double Offset)
 		{
-			foreach ( SliderNeedle indi in this )
+			foreach ( SliderNeedle needle in this )
 			{
-				indi.Draw( g, DrawRect, Scale, Orientation, Offset );
+				needle.Draw( g, DrawRect, Scale, Orientation, Offset );
 			}
 		}
 
@@ -142,9 +142,9 @@ namespace CyveDex.Controls
 		/// <param name="Offset">Offset from the control's border as a fraction of the control's dimension</param>
 		public void DrawFill(System.Drawing.Graphics g, Rectangle DrawRect, Scale Scale, ScaleOrientations Orientation, float Offset)
 		{
-			foreach ( SliderNeedle indi in this )
+			foreach ( SliderNeedle needle in this )
 			{
-				indi.DrawFill( g, DrawRect, Scale, Orientation, Offset);
+				needle.DrawFill( g, DrawRect, Scale, Orientation, Offset);
 			}
 		}
 
@@ -165,9 +165,9 @@ namespace CyveDex.Controls
 
 			// Every needle is tested and the last hit wins, so where needles overlap the later one
 			// in the list is captured. That is the one drawn last, on top.
-			foreach ( SliderNeedle indi in this )
+			foreach ( SliderNeedle needle in this )
 			{
-				if ( indi.CheckForCapture( XPos, YPos, Orientation ) )
+				if ( needle.CheckForCapture( XPos, YPos, Orientation ) )
 				{
 					CaptureIndex = iNeedle;
 				}
@@ -193,18 +193,18 @@ namespace CyveDex.Controls
 			bMoved  = false;
 			DrawAll = false;
 
-			foreach ( SliderNeedle indi in this )
+			foreach ( SliderNeedle needle in this )
 			{
 				// Every needle is positioned, so the loop does not stop at the first one that
 				// moved.
-				if ( indi.CalculatePosition( DrawRect, Scale, Orientation) )
+				if ( needle.CalculatePosition( DrawRect, Scale, Orientation) )
 				{
 					bMoved = true;
 				}
 
 				// Any enabled fill that is not a gradient makes the whole scale redraw. This is
 				// set even when no needle moved.
-				if ( indi.FillEnabled && indi.FillStyle != FillStyles.Gradient)
+				if ( needle.FillEnabled && needle.FillStyle != FillStyles.Gradient)
 				{
 					DrawAll = true;
 				}
