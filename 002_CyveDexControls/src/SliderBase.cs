@@ -103,9 +103,7 @@ namespace CyveDex.Controls
 			if ( orientation == ScaleOrientations.AntiClockwise )
 			{
 				SizeF txtSize   = g.MeasureString("A", Font);
-				// This local shadows the offset field, which is left unchanged here.
-				float offset    = 0.5f * txtSize.Height / DisplayRectangle.Height;
-				return offset;
+				return 0.5f * txtSize.Height / DisplayRectangle.Height;
 			}
 			else
 			{
@@ -226,7 +224,7 @@ namespace CyveDex.Controls
 		/// <returns>A value between 0 and 1 representing the relative position along the slider's path</returns>
 		protected double PositionToFraction(int XPos, int YPos)
 		{
-			double tmp;
+			double fraction;
 
 			// First calculate relative position on path as value between 0 and 1
 			Rectangle drawRect = this.DisplayRectangle;
@@ -237,39 +235,39 @@ namespace CyveDex.Controls
 			{
 				if ( !scale.AntiClockwise )
 				{
-					tmp = 1.0 - ( YPos / (double) drawRect.Height );
+					fraction = 1.0 - ( YPos / (double) drawRect.Height );
 				}
 				else
 				{
-					tmp = ( YPos / (double) drawRect.Height );
+					fraction = ( YPos / (double) drawRect.Height );
 				}
 			}
 			else // Clockwise
 			{
 				if ( scale.AntiClockwise )
 				{
-					tmp = 1.0 - ( XPos / (double) drawRect.Width );
+					fraction = 1.0 - ( XPos / (double) drawRect.Width );
 				}
 				else
 				{
-					tmp = ( XPos / (double) drawRect.Width );
+					fraction = ( XPos / (double) drawRect.Width );
 				}
 			}
 
 			// Truncate value so it's in range
-			if ( tmp > 1.0f - offset )
+			if ( fraction > 1.0f - offset )
 			{
-				tmp = (double)( 1.0f - offset );
+				fraction = 1.0f - offset;
 			}
-			else if ( tmp < offset )
+			else if ( fraction < offset )
 			{
-				tmp = (double) offset;
+				fraction = offset;
 			}
 
 			// Adjust values so they are scale range related
-			tmp = ( tmp - offset ) / (double)( 1.0f - 2.0f * offset);
+			fraction = ( fraction - offset ) / ( 1.0f - 2.0f * offset);
 
-			return tmp;
+			return fraction;
 		}
 
 
