@@ -33,7 +33,7 @@ namespace CyveDex.Controls
 			// This call is required by the Windows.Forms Form Designer.
 			InitializeComponent();
 			needle = new SliderNeedle();
-			needle.PropertyChanged += new PropertyChangedEventHandler(propertyHdlr);
+			needle.PropertyChanged += propertyHdlr;
 			needle.ObjectSearch += new EventHandler(searchHdlr);
 		}
 
@@ -64,11 +64,11 @@ namespace CyveDex.Controls
 		public override void Repaint(bool FullRedraw, Graphics g)
 		{
 			CalculateDisplayRectangle();
-			Rectangle scr = this.DisplayRectangle;
+			Rectangle drawRect = this.DisplayRectangle;
 
 			// Nothing is drawn unless the needle position changed, a full redraw was forced, or
 			// the control was resized.
-			if(needle.CalculatePosition(scr, scale, orientation) || FullRedraw || resized)
+			if(needle.CalculatePosition(drawRect, scale, orientation) || FullRedraw || resized)
 			{
 				/*
 				 * Need to redraw static items if we are forced, if we resized, or if our fill style
@@ -88,24 +88,24 @@ namespace CyveDex.Controls
 						resized = false;
 					}
 
-					Graphics tg = Graphics.FromImage(bmpBackground);
-					base.Repaint(true, tg);
-					base.SetDisplayRegion(tg);
+					Graphics scaleGraphics = Graphics.FromImage(bmpBackground);
+					base.Repaint(true, scaleGraphics);
+					base.SetDisplayRegion(scaleGraphics);
 					// The offset is computed on the background pass and kept in a field;
 					// needle-only repaints reuse the last value.
-					offset = GetOffsetRatio(tg);
-					needle.DrawFill(tg, scr, scale, orientation, offset);
-					scale.Draw(tg, scr, orientation, Font, offset);
-					tg.Dispose();
+					offset = GetOffsetRatio(scaleGraphics);
+					needle.DrawFill(scaleGraphics, drawRect, scale, orientation, offset);
+					scale.Draw(scaleGraphics, drawRect, orientation, Font, offset);
+					scaleGraphics.Dispose();
 				}
 
 				// Each repaint draws the needle on a copy of the cached background, so the next
 				// frame starts from the static picture without the old needle.
 				Bitmap bmp = (Bitmap)bmpBackground.Clone();
-				Graphics tg2 = Graphics.FromImage(bmp);
-				base.SetDisplayRegion(tg2);
-				needle.Draw(tg2, scr, scale, orientation, offset);
-				tg2.Dispose();
+				Graphics needleGraphics = Graphics.FromImage(bmp);
+				base.SetDisplayRegion(needleGraphics);
+				needle.Draw(needleGraphics, drawRect, scale, orientation, offset);
+				needleGraphics.Dispose();
 				g.DrawImage(bmp, 0, 0);
 				bmp.Dispose();
 			}
@@ -125,7 +125,7 @@ namespace CyveDex.Controls
 				// property changes or searches into this control.
 				if(needle != null)
 				{
-					needle.PropertyChanged -= new PropertyChangedEventHandler(propertyHdlr);
+					needle.PropertyChanged -= propertyHdlr;
 					needle.ObjectSearch -= new EventHandler(searchHdlr);
 				}
 				needle = value;
@@ -133,7 +133,7 @@ namespace CyveDex.Controls
 				// without a null check.
 				if(needle != null)
 				{
-					needle.PropertyChanged += new PropertyChangedEventHandler(propertyHdlr);
+					needle.PropertyChanged += propertyHdlr;
 					needle.ObjectSearch += new EventHandler(searchHdlr);
 				}
 				OnPropertyChanged("Needle");
@@ -186,8 +186,7 @@ namespace CyveDex.Controls
 		/// If false, the drag_release setting will not be used.</param>
 		private void SetValueFromInput(int XPos, int YPos, bool drag_release)
 		{
-			double frac = PositionToFraction(XPos, YPos);
-			needle.SetValueFromInput(frac, drag_release, scale);
+			needle.SetValueFromInput(PositionToFraction(XPos, YPos), drag_release, scale);
 		}
 		#endregion
 

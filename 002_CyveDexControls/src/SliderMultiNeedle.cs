@@ -29,8 +29,8 @@ namespace CyveDex.Controls
 			captureIndex = -1;
 
 			needles = new SliderNeedleCollection();
-			needles.PropertyChanged += new PropertyChangedEventHandler(propertyHdlr);
-			needles.ObjectSearch += new ObjectSearchEventHandler(searchHdlr);
+			needles.PropertyChanged += propertyHdlr;
+			needles.ObjectSearch += searchHdlr;
 		}
 
 		/// <summary> 
@@ -115,12 +115,12 @@ namespace CyveDex.Controls
 				// The needles are drawn on a copy, so the cached background stays free of needles.
 				Bitmap bmpDisplay = (Bitmap) bmpBackground.Clone();
 
-				Graphics g2 = Graphics.FromImage (bmpDisplay);
+				Graphics needleGraphics = Graphics.FromImage (bmpDisplay);
 				
-				SetDisplayRegion(g2);
+				SetDisplayRegion(needleGraphics);
 
-				needles.Draw(g2, DrawRect, scale, orientation, offset);
-				g2.Dispose();
+				needles.Draw(needleGraphics, DrawRect, scale, orientation, offset);
+				needleGraphics.Dispose();
 
 				g.DrawImage (bmpDisplay, 0, 0);
 
@@ -143,16 +143,15 @@ namespace CyveDex.Controls
 			{
 				if (needles != null)
 				{
-					// A new delegate built from the same method removes the earlier subscription,
-					// because delegates compare by target and method.
-					needles.PropertyChanged -= new PropertyChangedEventHandler(propertyHdlr);
-					needles.ObjectSearch -= new ObjectSearchEventHandler(searchHdlr);
+					// The handlers kept in the base are detached from the outgoing collection.
+					needles.PropertyChanged -= propertyHdlr;
+					needles.ObjectSearch -= searchHdlr;
 				}
 				needles = value;
 				if (needles != null)
 				{
-					needles.PropertyChanged += new PropertyChangedEventHandler(propertyHdlr);
-					needles.ObjectSearch += new ObjectSearchEventHandler(searchHdlr);
+					needles.PropertyChanged += propertyHdlr;
+					needles.ObjectSearch += searchHdlr;
 				}
 				OnPropertyChanged("Needles");
 			}
@@ -199,9 +198,9 @@ namespace CyveDex.Controls
 			// captureIndex is set by CheckForCapture.
 			if (Enabled && e.Button == MouseButtons.Left && needles.CheckForCapture(e.X, e.Y, orientation, out captureIndex) )
 			{
-				double val = PositionToFraction(e.X, e.Y);
+				double fraction = PositionToFraction(e.X, e.Y);
 				Capture = true;
-				needles [captureIndex].SetValueFromInput(val, false, scale);
+				needles [captureIndex].SetValueFromInput(fraction, false, scale);
 			}
 			base.OnMouseDown (e);
 		}
@@ -210,8 +209,7 @@ namespace CyveDex.Controls
 		{
 			if (Enabled && Capture && captureIndex >= 0)
 			{
-				double val = PositionToFraction(e.X, e.Y);
-				needles [captureIndex].SetValueFromInput(val, false, scale);
+				needles [captureIndex].SetValueFromInput(PositionToFraction(e.X, e.Y), false, scale);
 			}
 			
 			base.OnMouseMove (e);
@@ -226,8 +224,7 @@ namespace CyveDex.Controls
 				{
 					// A needle that does not update during a drag takes its final value only here,
 					// on release.
-					double val = PositionToFraction(e.X, e.Y);
-					needles [captureIndex].SetValueFromInput(val, true, scale);
+					needles [captureIndex].SetValueFromInput(PositionToFraction(e.X, e.Y), true, scale);
 				}
 
 				// And then, if we are doing AutoReturn, do that
