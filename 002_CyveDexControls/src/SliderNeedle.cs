@@ -197,15 +197,15 @@ namespace CyveDex.Controls
 						{
 							// Start and Finish may be given in either order, so they are put in
 							// order before scaling.
-							double start1 = start, finish1 = finish;
+							double orderedStart = start, orderedFinish = finish;
 							if (start > finish)
 							{
-								start1 = finish;
-								finish1 = start;
+								orderedStart = finish;
+								orderedFinish = start;
 							}
 
-							int xmin = ScaleX(start1);
-							int xmax = ScaleX(finish1);
+							int xmin = ScaleX(orderedStart);
+							int xmax = ScaleX(orderedFinish);
 
 							if (XPos >= xmin && XPos <= xmax)
 							{
@@ -217,15 +217,15 @@ namespace CyveDex.Controls
 					{
 						if (XPos >= min && XPos <= max)
 						{
-							double start1 = start, finish1 = finish;
+							double orderedStart = start, orderedFinish = finish;
 							if (start > finish)
 							{
-								start1 = finish;
-								finish1 = start;
+								orderedStart = finish;
+								orderedFinish = start;
 							}
 
-							int ymin = ScaleY(start1);
-							int ymax = ScaleY(finish1);
+							int ymin = ScaleY(orderedStart);
+							int ymax = ScaleY(orderedFinish);
 
 							if (YPos >= ymin && YPos <= ymax)
 							{
@@ -319,8 +319,7 @@ namespace CyveDex.Controls
 						curPixel = DrawRect.Height * currentValue;
 						lastPixel = DrawRect.Height * lastValue;
 					}
-					double pixelChange = Math.Abs(curPixel - lastPixel);
-					if (pixelChange > 1.0)
+					if (Math.Abs(curPixel - lastPixel) > 1.0)
 					{
 						result = true;
 					}
@@ -342,11 +341,11 @@ namespace CyveDex.Controls
 
 			if (!visible) return;
 				
-			double start1 = start, finish1 = finish;
+			double orderedStart = start, orderedFinish = finish;
 			if (start > finish)
 			{
-				start1 = finish;
-				finish1 = start;
+				orderedStart = finish;
+				orderedFinish = start;
 			}
 
 			if (krtValue is CyveDex.Values.Double )
@@ -354,14 +353,14 @@ namespace CyveDex.Controls
 				switch (style)
 				{
 					case SliderNeedleStyles.Handle:
-						DrawNeedleHandle(g, start1, finish1, objScale, Orientation, Offset);
+						DrawNeedleHandle(g, orderedStart, orderedFinish, objScale, Orientation, Offset);
 						break;
 					case SliderNeedleStyles.Arrow:
 					case SliderNeedleStyles.ReverseArrow:
-						DrawNeedleArrow(g, start1, finish1, objScale, Orientation, Offset);
+						DrawNeedleArrow(g, orderedStart, orderedFinish, objScale, Orientation, Offset);
 						break;
 					case SliderNeedleStyles.Line:
-						DrawNeedleLine(g, start1, finish1, objScale, Orientation, Offset);
+						DrawNeedleLine(g, orderedStart, orderedFinish, objScale, Orientation, Offset);
 						break;
 				}
 			}
@@ -610,29 +609,29 @@ namespace CyveDex.Controls
 		{
 			if (double.IsNaN(currentValue)) return;
 
-			Point start1 = new Point();
-			Point finish1 = new Point();
+			Point startPoint = new Point();
+			Point finishPoint = new Point();
 
 			if (Orientation == ScaleOrientations.Horizontal)
 			{
-				start1.X = ScaleX(start);
-				finish1.X = ScaleX(finish);
+				startPoint.X = ScaleX(start);
+				finishPoint.X = ScaleX(finish);
 
 				if (objScale.AntiClockwise)
 				{
 					if (currentValue < 0.0)
 					{
-						start1.Y = ScaleY(Offset) - 8;
+						startPoint.Y = ScaleY(Offset) - 8;
 					}
 					else
 					{
 						if (currentValue > 1.0)
 						{
-							start1.Y = ScaleY(1.0 - Offset) + 8;
+							startPoint.Y = ScaleY(1.0 - Offset) + 8;
 						}
 						else
 						{
-							start1.Y = ScaleY(Offset + (1.0 - 2.0 * Offset) * currentValue);
+							startPoint.Y = ScaleY(Offset + (1.0 - 2.0 * Offset) * currentValue);
 						}
 					}
 				}
@@ -640,43 +639,43 @@ namespace CyveDex.Controls
 				{
 					if (currentValue < 0.0)
 					{
-						start1.Y = ScaleY(1.0 - Offset) + 8;
+						startPoint.Y = ScaleY(1.0 - Offset) + 8;
 					}
 					else
 					{
 						if (currentValue > 1.0)
 						{
-							start1.Y = ScaleY(Offset) - 8;
+							startPoint.Y = ScaleY(Offset) - 8;
 						}
 						else
 						{
-							start1.Y = ScaleY(1.0 - Offset - (1.0 - 2.0 * Offset) * currentValue);
+							startPoint.Y = ScaleY(1.0 - Offset - (1.0 - 2.0 * Offset) * currentValue);
 						}
 					}
 				}
-				finish1.Y = start1.Y;
-				currentPixel = finish1.Y;
+				finishPoint.Y = startPoint.Y;
+				currentPixel = finishPoint.Y;
 			}
 			else
 			{
-				start1.Y = ScaleY(start);
+				startPoint.Y = ScaleY(start);
 				// One pixel is added to the end. The shown code does not say why.
-				finish1.Y = ScaleY(finish) + 1;
+				finishPoint.Y = ScaleY(finish) + 1;
 
 				if (objScale.AntiClockwise)
 				{
-					start1.X = ScaleX(1.0 - Offset - (1.0 - 2.0 * Offset) * currentValue);
+					startPoint.X = ScaleX(1.0 - Offset - (1.0 - 2.0 * Offset) * currentValue);
 				}
 				else
 				{
-					start1.X = ScaleX(Offset + (1.0 - 2.0 * Offset) * currentValue);
+					startPoint.X = ScaleX(Offset + (1.0 - 2.0 * Offset) * currentValue);
 				}
-				finish1.X = start1.X;
-				currentPixel = finish1.X;
+				finishPoint.X = startPoint.X;
+				currentPixel = finishPoint.X;
 			}
 
 			Pen penNeedle = new Pen (color, width);
-			g.DrawLine(penNeedle, start1, finish1);
+			g.DrawLine(penNeedle, startPoint, finishPoint);
 
 			penNeedle.Dispose();
 		}
@@ -727,11 +726,11 @@ namespace CyveDex.Controls
 				Rectangle barRect = new Rectangle();
 
 				float lastThresholdVal;
-				float nextThresholdVal;
+				float fillEndVal;
 
 				bool antiClockwise = objScale.AntiClockwise;
-				float maxMinRange = 1.0f - 2.0f * (float) offset;
-				float maxOffset = 1.0f - (float) offset;
+				float maxMinRange = 1.0f - 2.0f * offset;
+				float maxOffset = 1.0f - offset;
 
 				if (orientation == ScaleOrientations.Horizontal)
 				{
@@ -760,7 +759,7 @@ namespace CyveDex.Controls
 					// uses fillColor.
 					int j;
 					float nextVal = lastThresholdVal;
-					nextThresholdVal = (float) currentValue;
+					fillEndVal = (float) currentValue;
 					for (j = 0; j < thresholdCount; j++)
 					{
 						if (thresholds[j].Enabled )
@@ -784,7 +783,7 @@ namespace CyveDex.Controls
 					}
 					do
 					{
-						float curVal = (nextVal >= nextThresholdVal) ? nextThresholdVal : nextVal;
+						float curVal = (nextVal >= fillEndVal) ? fillEndVal : nextVal;
 
 						if (orientation == ScaleOrientations.Horizontal)
 						{
@@ -816,7 +815,7 @@ namespace CyveDex.Controls
 
 						// Stop once the slice reached the value or the thresholds have run out.
 						// Otherwise the next slice takes the colour of the threshold just passed.
-						if (nextVal >= nextThresholdVal || j >= thresholdCount)
+						if (nextVal >= fillEndVal || j >= thresholdCount)
 						{
 							break;
 						}
@@ -826,7 +825,7 @@ namespace CyveDex.Controls
 						while (j < thresholdCount && !thresholds[j].Enabled )
 							j++;
 						nextVal = (j == thresholdCount) ?
-							nextThresholdVal :
+							fillEndVal :
 							objScale.ValueToFraction((float)thresholds[j].Value);
 
 					} while (true);
@@ -838,7 +837,7 @@ namespace CyveDex.Controls
 					// downward and skipping disabled ones.
 					int j;
 					float nextVal = lastThresholdVal;
-					nextThresholdVal = (float) currentValue;
+					fillEndVal = (float) currentValue;
 					for (j = thresholdCount - 1; j >= 0; j--)
 					{
 						nextVal = objScale.ValueToFraction((float)thresholds[j].Value);
@@ -857,7 +856,7 @@ namespace CyveDex.Controls
 					}
 					do
 					{
-						float curVal = (nextVal <= nextThresholdVal) ? nextThresholdVal : nextVal;
+						float curVal = (nextVal <= fillEndVal) ? fillEndVal : nextVal;
 
 						if (orientation == ScaleOrientations.Horizontal)
 						{
@@ -886,7 +885,7 @@ namespace CyveDex.Controls
 
 						g.FillRectangle (brFill, barRect);
 
-						if (nextVal <= nextThresholdVal || j < 0)
+						if (nextVal <= fillEndVal || j < 0)
 						{
 							break;
 						}
@@ -896,7 +895,7 @@ namespace CyveDex.Controls
 						while (j >= 0 && !thresholds[j].Enabled )
 							j--;
 						nextVal = (j < 0) ?
-							nextThresholdVal :
+							fillEndVal :
 							objScale.ValueToFraction((float)thresholds[j].Value);
 
 					} while (true);
@@ -925,8 +924,8 @@ namespace CyveDex.Controls
 				Rectangle barRect = new Rectangle();
 
 				bool antiClockwise = objScale.AntiClockwise;
-				float maxMinRange = 1.0f - 2.0f * (float) offset;
-				float maxOffset = 1.0f - (float) offset;
+				float maxMinRange = 1.0f - 2.0f * offset;
+				float maxOffset = 1.0f - offset;
 
 				if (orientation == ScaleOrientations.Horizontal)
 				{
