@@ -12,7 +12,7 @@ Public Class dlgNewAbout
         Me.Close()
     End Sub
 
-    Private Sub Dialog1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub dlgNewAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Set the title of the form.
         Dim applicationTitle As String
         If My.Application.Info.Title <> "" Then
@@ -25,16 +25,16 @@ Public Class dlgNewAbout
         ' use info.xxx to pick off data from Project -> Propeties -> Publicsh Tab and Options Tab
         lblAppName.Text = My.Application.Info.ProductName
         appVerString = String.Format("Application Version: {0}", My.Application.Info.Version.ToString)
-        Dim tempver = LB_DriverVersion().ToString
+        Dim drvVerDigits = LB_DriverVersion().ToString
         Dim drvVer As String
-        Select Case tempver.Length
+        Select Case drvVerDigits.Length
             Case 5, 6
-                With tempver
-                    drvVer = IIf(tempver.Length = 5, .Substring(0, 1), .Substring(0, 2)) & "." & .Substring(tempver.Length - 3, 1) & "." & .Substring(tempver.Length - 2, 1) & "." & .Substring(tempver.Length - 1, 1)
+                With drvVerDigits
+                    drvVer = IIf(drvVerDigits.Length = 5, .Substring(0, 1), .Substring(0, 2)) & "." & .Substring(drvVerDigits.Length - 3, 1) & "." & .Substring(drvVerDigits.Length - 2, 1) & "." & .Substring(drvVerDigits.Length - 1, 1)
                 End With
             ' Other lengths are shown as the raw number.
             Case Else
-                drvVer = tempver
+                drvVer = drvVerDigits
         End Select
         drvVerString = String.Format("Driver Version: {0}", drvVer)
         ' Pre-fill 100 characters; 99 is passed as the length limit.
