@@ -1,14 +1,14 @@
 Friend Module Utilities
-    Private WithEvents bww As System.ComponentModel.BackgroundWorker
+    Private WithEvents bwDownloadDlg As System.ComponentModel.BackgroundWorker
     Public INIT_DONE As Boolean = False
 
 
     Public Sub InitializeDevice(ByVal frm As design_III.frmMain, ByRef addr As Integer, _
                                 ByRef SN As String, ByRef modelNumber As MODEL_NUMBER)
 
-        bww = New System.ComponentModel.BackgroundWorker
+        bwDownloadDlg = New System.ComponentModel.BackgroundWorker
         ' The dialog runs on a worker thread, so initialization below proceeds while it is shown.
-        bww.RunWorkerAsync()
+        bwDownloadDlg.RunWorkerAsync()
         frm.StartPosition = FormStartPosition.CenterScreen
         ' Result 1 means success and gives one beep; any other result gives two.
         If LB_InitializeSensor_Addr(addr) = 1 Then
@@ -23,7 +23,7 @@ Friend Module Utilities
         INIT_DONE = True
     End Sub
 
-    Private Sub bww_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bww.DoWork
+    Private Sub bwDownloadDlg_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwDownloadDlg.DoWork
         dlgDownloadData.ShowDialog()
     End Sub
 End Module
