@@ -11,7 +11,7 @@ Namespace Global.GblThreadDecls
         ' Settings
         Public Freq As Double = 1000000000.0                ' Hz
         Public SwpTime As Long = 1000                       ' usec
-        Public SwpTimeIdx As Integer = 6                    ' index into traceBins/sweepTime
+        Public SwpTimeIdx As Integer = design_III.frmMain.SWP_TIME_IDX.ST_1000 ' index into traceBins/sweepTime
         Public OffsetEnabled As Boolean = False
         Public OffsetVal As Double = 0.0                    ' dB
         Public TrgSrc As DLL_Ifc.TRIGGER_SOURCE = DLL_Ifc.TRIGGER_SOURCE.INTERNAL
