@@ -106,7 +106,6 @@ Public Class SelectDevice
 
 
     Private Sub btnID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnID.Click
-        Dim result As Integer
-        result = LB_BlinkLED_Addr(DevDesc(lstDevAddresses.SelectedIndex).addr)
+        LB_BlinkLED_Addr(DevDesc(lstDevAddresses.SelectedIndex).addr)
     End Sub
 End Class
