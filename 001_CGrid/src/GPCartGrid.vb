@@ -210,7 +210,7 @@ Public Class GPCartGrid
     ' the lower vertical limit of the grid
     Public ReadOnly Property GridRangeTGVMin() As Single
         Get
-            Return m_grid.GridBoundary(CInt(Gbl.SIDES.BOTTOM))
+            Return m_grid.GridBoundary(Gbl.SIDES.BOTTOM)
         End Get
     End Property
 

@@ -78,13 +78,13 @@ Module Gbl
         offsetY = 0.0
 
         ' set the scale parameters in m_lp
-        scaleX = drawingRect.Width * (1 - bdrDef.DynamicBorders(CInt(Gbl.SIDES.LEFT)) - bdrDef.DynamicBorders(CInt(Gbl.SIDES.RIGHT))) / (grdDef.GridBoundary(CInt(Gbl.SIDES.RIGHT)) - grdDef.GridBoundary(CInt(Gbl.SIDES.LEFT)))
-        scaleY = drawingRect.Height * (1 - bdrDef.DynamicBorders(CInt(Gbl.SIDES.TOP)) - bdrDef.DynamicBorders(CInt(Gbl.SIDES.BOTTOM))) / (grdDef.GridBoundary(CInt(Gbl.SIDES.BOTTOM)) - grdDef.GridBoundary(CInt(Gbl.SIDES.TOP)))
+        scaleX = drawingRect.Width * (1 - bdrDef.DynamicBorders(Gbl.SIDES.LEFT) - bdrDef.DynamicBorders(Gbl.SIDES.RIGHT)) / (grdDef.GridBoundary(Gbl.SIDES.RIGHT) - grdDef.GridBoundary(Gbl.SIDES.LEFT))
+        scaleY = drawingRect.Height * (1 - bdrDef.DynamicBorders(Gbl.SIDES.TOP) - bdrDef.DynamicBorders(Gbl.SIDES.BOTTOM)) / (grdDef.GridBoundary(Gbl.SIDES.BOTTOM) - grdDef.GridBoundary(Gbl.SIDES.TOP))
         m_lp.Scale(scaleX, scaleY, Drawing2D.MatrixOrder.Append)
 
         ' calculate and set the translation offsets
-        offsetX = CSng(drawingRect.Width * bdrDef.DynamicBorders(CInt(Gbl.SIDES.LEFT)) + (-scaleX) * grdDef.GridBoundary(CInt(Gbl.SIDES.LEFT)))
-        offsetY = CSng(drawingRect.Height * bdrDef.DynamicBorders(CInt(Gbl.SIDES.TOP)) + (-scaleY) * grdDef.GridBoundary(CInt(Gbl.SIDES.TOP)))
+        offsetX = drawingRect.Width * bdrDef.DynamicBorders(Gbl.SIDES.LEFT) + (-scaleX) * grdDef.GridBoundary(Gbl.SIDES.LEFT)
+        offsetY = drawingRect.Height * bdrDef.DynamicBorders(Gbl.SIDES.TOP) + (-scaleY) * grdDef.GridBoundary(Gbl.SIDES.TOP)
         ' The translation is appended after the scale, so points are scaled first and then
         ' shifted. OffsetX = 500 * 0.1 - 4 * 0 = 50 maps grid 0 to 50 and grid 100 to 450. The X
         ' and Y of drawingRect are not used.
