@@ -161,8 +161,7 @@ Public Class Gates
             If ValidGateIndex(idx) Then
                 Return m_gates(idx).Color
             End If
-            Dim emptyColor As New System.Drawing.Color
-            Return emptyColor
+            Return New System.Drawing.Color
         End Get
         Set(ByVal Value As System.Drawing.Color)
             If ValidGateIndex(idx) Then
@@ -370,7 +369,7 @@ Public Class Gates
     Public Shared Function IndexOfClosestX(ByVal x As Single, ByVal tr As Trace) As Integer
         ' The bisection relies on the trace's points being in ascending X order. An X before the
         ' first point or after the last gives index 0 or the last index.
-        Dim indx, found As Integer
+        Dim indx As Integer
 
         Dim lo As Integer = 0
         Dim hi As Integer = tr.Length - 1
@@ -534,8 +533,6 @@ Public Class Gates
         Dim style As FontStyle
 
         Dim defSize As Single
-        Dim xpos(1) As Single
-        Dim xposA, xposB As Single
 
         If Not ValidGateIndex(idx) Then Exit Sub
         style = CType(IIf(m_gates(idx).GateActv, FontStyle.Underline, FontStyle.Regular), FontStyle)
@@ -543,9 +540,6 @@ Public Class Gates
         ' The base size is never below 6 points, so the smallest font, VERY_SMALL when inactive,
         ' is at least 2 points.
         defSize = Math.Max(GridFontSize, 6.0F)
-
-        xposA = m_gates(idx).SideA
-        xposB = m_gates(idx).SideB
 
         If tr.Length() > 10 Then
 

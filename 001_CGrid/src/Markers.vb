@@ -103,7 +103,6 @@ Public Class Markers
   ' -----------------------------------
   ' -----  Medium Marker Per SOM  -----
   ' -----------------------------------
-  Dim m_mkrSizeSet As Boolean
   Private m_mediumMkrSize As SizeF
 
 #End Region

@@ -366,8 +366,7 @@ Public Class NotationCell
   '----------------------------
   Public Property RegionOrigin() As PointF
     Get
-      Dim origin As New PointF(m_RegionRect.X, m_RegionRect.Y)
-        Return (origin)
+      Return New PointF(m_RegionRect.X, m_RegionRect.Y)
     End Get
     Set(ByVal Value As PointF)
       m_RegionRect.X = Value.X

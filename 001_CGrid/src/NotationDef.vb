@@ -380,7 +380,6 @@ Public Class NotationDef
 
         Dim iRow As Integer
         Dim iCol As Integer
-        Dim rct As RectangleF = New RectangleF(0, 0, 0, 0)
 
         For iRow = 0 To NUM_ROWS - 1
             For iCol = 0 To NUM_COLS - 1

@@ -38,13 +38,11 @@ Public Class Trace
    Private m_pkExcursionCrit As Double = 3.0
 
    Public Function MarkerIsVisible(ByVal idx As Integer, ByVal grid As GridDefinition) As Boolean
-      Dim bln As Boolean = m_mkrs.IsVisible(idx, grid)
-      Return bln
+      Return m_mkrs.IsVisible(idx, grid)
    End Function
 
    Public Function GateIsVisible(ByVal idx As Integer, ByVal grid As GridDefinition) As Boolean
-      Dim bln As Boolean = m_gates.IsVisible(idx, grid)
-      Return bln
+      Return m_gates.IsVisible(idx, grid)
    End Function
 
    ''' <summary>
@@ -713,7 +711,6 @@ Public Class Trace
    ''' <remarks></remarks>
    Public Property GatePosition(ByVal idx As Integer) As Single()
       Get
-         Dim sides(1) As Single
          GatePosition = m_gates.GatePosition(idx)
       End Get
       Set(ByVal Value As Single())
@@ -821,7 +818,7 @@ Public Class Trace
       If (Length() > 0) Then
          Try
             If m_trace Is Nothing Then Exit Sub
-            Dim i, j, k As Integer
+            Dim i, j As Integer
             Dim r As New RectangleF
             Dim minX, maxX, minY, maxY As Single
             grid.GetGridBoundary(minX, minY, maxX, maxY)
