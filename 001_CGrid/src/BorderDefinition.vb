@@ -30,7 +30,7 @@ Public Class BorderDefinition
     Private Function SET_BORDER_ARRAY(ByVal value() As Single) As Boolean
         If (value.GetUpperBound(0) = 3) Then
             Dim eachBorder As Integer
-            For eachBorder = 0 To 3
+            For eachBorder = Gbl.SIDES.FIRST_SIDE To Gbl.SIDES.LAST_SIDE
                 If (VALID_BORDER(value(eachBorder)) = False) Then
                     Return False
                 End If
@@ -48,7 +48,7 @@ Public Class BorderDefinition
     Private Function SET_DYNAMIC_BORDER_ARRAY(ByVal value() As Single) As Boolean
         If (value.GetUpperBound(0) = 3) Then
             Dim eachBorder As Integer
-            For eachBorder = 0 To 3
+            For eachBorder = Gbl.SIDES.FIRST_SIDE To Gbl.SIDES.LAST_SIDE
                 If (VALID_BORDER(value(eachBorder)) = False) Then
                     Return False
                 End If
@@ -124,20 +124,20 @@ Public Class BorderDefinition
     Public Sub SetBorders(ByVal left As Single, ByVal top As Single, ByVal right As Single, ByVal bottom As Single)
         Dim newBorders(3) As Single
 
-        newBorders(0) = left
-        newBorders(1) = top
-        newBorders(2) = right
-        newBorders(3) = bottom
+        newBorders(Gbl.SIDES.LEFT) = left
+        newBorders(Gbl.SIDES.TOP) = top
+        newBorders(Gbl.SIDES.RIGHT) = right
+        newBorders(Gbl.SIDES.BOTTOM) = bottom
 
         SET_BORDER_ARRAY(newBorders)
     End Sub
     Public Sub SetDynamicBorders(ByVal left As Single, ByVal top As Single, ByVal right As Single, ByVal bottom As Single)
         Dim newBorders(3) As Single
 
-        newBorders(0) = left
-        newBorders(1) = top
-        newBorders(2) = right
-        newBorders(3) = bottom
+        newBorders(Gbl.SIDES.LEFT) = left
+        newBorders(Gbl.SIDES.TOP) = top
+        newBorders(Gbl.SIDES.RIGHT) = right
+        newBorders(Gbl.SIDES.BOTTOM) = bottom
 
         SET_DYNAMIC_BORDER_ARRAY(newBorders)
     End Sub
@@ -149,7 +149,7 @@ Public Class BorderDefinition
     ''' </summary>
     Public Sub New()
         Dim eachBorder As Integer
-        For eachBorder = 0 To 3
+        For eachBorder = Gbl.SIDES.FIRST_SIDE To Gbl.SIDES.LAST_SIDE
             m_Borders(eachBorder) = DEFALUT_BORDER
         Next
     End Sub
@@ -162,10 +162,10 @@ Public Class BorderDefinition
     Public Sub New(ByVal left As Single, ByVal top As Single, ByVal right As Single, ByVal bottom As Single)
         Dim newBorders(3) As Single
 
-        newBorders(0) = left
-        newBorders(1) = top
-        newBorders(2) = right
-        newBorders(3) = bottom
+        newBorders(Gbl.SIDES.LEFT) = left
+        newBorders(Gbl.SIDES.TOP) = top
+        newBorders(Gbl.SIDES.RIGHT) = right
+        newBorders(Gbl.SIDES.BOTTOM) = bottom
 
         SET_BORDER_ARRAY(newBorders)
     End Sub

@@ -722,7 +722,7 @@ Public Class GPCartGrid
     Public Sub InactivateAllGates()
         If Not (m_trace Is Nothing) Then
             ' This clears gates 0 through 4. Any gate index above 4 is left as it is.
-            For i As Integer = 0 To 4
+            For i As Integer = Gates.FIRST_GATE To Gates.LAST_GATE
                 m_trace.InactivateGate(i)
             Next i
         End If

@@ -213,7 +213,7 @@ Public Class NotationDef
                 If m_Notation(i, RIGHT_COL).Visible Then _
                     bdrs(Gbl.SIDES.RIGHT) = lclMax(bdrs(Gbl.SIDES.RIGHT), m_Notation(i, RIGHT_COL).MeasuredSize.Width / rect.Width)
             Next i
-            For i = 0 To 3
+            For i = Gbl.SIDES.FIRST_SIDE To Gbl.SIDES.LAST_SIDE
                 bdrs(i) = lclMin(bdrs(i), BorderDefinition.MAX_BORDER)
             Next i
         End If

@@ -51,7 +51,7 @@ Public Class Trace
    ''' </summary>
    Public Sub AllMarkersOff()
       Dim i As Integer
-      For i = 0 To 9
+      For i = Markers.FIRST_MKR To Markers.LAST_MKR
          m_mkrs.MkrState(i) = Markers.MkrStates.OFF
       Next
    End Sub
@@ -563,7 +563,7 @@ Public Class Trace
    ''' </summary>
    Public Sub AllGatesOff()
       Dim i As Integer
-      For i = 0 To 4
+      For i = Gates.FIRST_GATE To Gates.LAST_GATE
          m_gates.GateState(i) = Gates.GATE_STATES.GATE_OFF
       Next
    End Sub
@@ -848,7 +848,7 @@ Public Class Trace
             g.DrawLines(p, m_trace)
 
             ' PAINT THE MARKERS
-            For i = 0 To 9
+            For i = Markers.FIRST_MKR To Markers.LAST_MKR
                ' A marker within the trace's first and last X snaps to the nearest sample after the
                ' cleanup above, so it takes the replaced Y values; a delta marker's delta position
                ' does the same. Outside them a marker keeps its place, out of view.
@@ -864,7 +864,7 @@ Public Class Trace
             Next i
 
             ' PAINT THE GATES
-            For j = 0 To 4
+            For j = Gates.FIRST_GATE To Gates.LAST_GATE
                If (m_gates.IsVisible(j, grid)) Then
                   m_gates.PaintGate(j, Me, g, grid)
                End If
@@ -956,7 +956,7 @@ Public Class Trace
       Array.Copy(pts, m_trace, pts.Length)
 
       ' LOCATE AND RESET THE NEW LOCATION OF ANY ON MARKERS
-      For i = 0 To 9
+      For i = Markers.FIRST_MKR To Markers.LAST_MKR
          If (m_mkrs.MkrState(i) = Markers.MkrStates.NORMAL) Then
             ' Only markers strictly inside the first and last X of the new data move. A marker at
             ' or beyond either end keeps its old point.
@@ -982,7 +982,7 @@ Public Class Trace
       Next i
 
       ' LOCATE AND RESET THE NEW LOCATION OF ANY ON GATES
-      For i = 0 To 4
+      For i = Gates.FIRST_GATE To Gates.LAST_GATE
          ' Only a gate that is on is snapped. Each side within the new data's X range moves to the
          ' X of its nearest data point; a side outside it keeps its place.
          If (m_gates.GateState(i) = Gates.GATE_STATES.OFF) Then Continue For
