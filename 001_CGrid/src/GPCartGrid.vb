@@ -632,12 +632,12 @@ Public Class GPCartGrid
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
         ' TransformPoints works on an array in place, so the single point is wrapped in a
         ' one-element array.
-        Dim tmp(0) As PointF
-        tmp(0).X = pt.X
-        tmp(0).Y = pt.Y
-        m.TransformPoints(tmp)
+        Dim mapped(0) As PointF
+        mapped(0).X = pt.X
+        mapped(0).Y = pt.Y
+        m.TransformPoints(mapped)
         m.Dispose()
-        Return (tmp(0))
+        Return (mapped(0))
     End Function
 
     ''' <summary>
@@ -650,31 +650,31 @@ Public Class GPCartGrid
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
         ' The array is cloned so the in-place transform does not overwrite the caller's
         ' points.
-        Dim tmp() As PointF = CType(pt.Clone(), PointF())
-        m.TransformPoints(tmp)
+        Dim mapped() As PointF = CType(pt.Clone(), PointF())
+        m.TransformPoints(mapped)
         m.Dispose()
-        Return (tmp)
+        Return (mapped)
     End Function
 
     Public Function World2DeviceCoordinates(ByVal pt As PointF) As PointF
         'create the matix for mapping from world to device
         Dim m As Matrix = WorldScaling(ClientRectangle, m_grid, m_border)
-        Dim tmp(0) As PointF
-        tmp(0).X = pt.X
-        tmp(0).Y = pt.Y
-        m.TransformPoints(tmp)
+        Dim mapped(0) As PointF
+        mapped(0).X = pt.X
+        mapped(0).Y = pt.Y
+        m.TransformPoints(mapped)
         m.Dispose()
-        Return (tmp(0))
+        Return (mapped(0))
     End Function
 
     Public Function World2DeviceCoordinates(ByVal pt() As PointF) As PointF()
 
         'create the matix for mapping from world to device
         Dim m As Matrix = WorldScaling(ClientRectangle, m_grid, m_border)
-        Dim tmp() As PointF = CType(pt.Clone(), PointF())
-        m.TransformPoints(tmp)
+        Dim mapped() As PointF = CType(pt.Clone(), PointF())
+        m.TransformPoints(mapped)
         m.Dispose()
-        Return (tmp)
+        Return (mapped)
     End Function
 
     '#### NotationMapping ####
@@ -730,43 +730,43 @@ Public Class GPCartGrid
 
     ''''''''''' Response to mouse clicks ''''''''''''
     Private Sub GPCartGrid_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
-        Dim strRow, strCol As Integer
+        Dim row, col As Integer
 
         'create the matix for mapping from device to world
-        Dim tmp(0) As PointF
-        tmp(0).X = e.X
-        tmp(0).Y = e.Y
+        Dim worldPt(0) As PointF
+        worldPt(0).X = e.X
+        worldPt(0).Y = e.Y
         ' map it to world
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
-        m.TransformPoints(tmp)
+        m.TransformPoints(worldPt)
         m.Dispose()
         ' The label test runs first and uses device pixels, so a clickable label that overlaps
         ' the grid raises NotationClick and never GridClick. The grid test uses the mapped
         ' world point.
-        If (Not m_notation.PointOverAvticeText(New PointF(e.X, e.Y), strRow, strCol)) Then
-            If (m_grid.PointInGird(tmp(0))) Then
-                Dim obj As New GridEventArgs()
-                obj.MouseX = e.X
-                obj.MouseY = e.Y
-                obj.ScaledPt.X = tmp(0).X
-                obj.ScaledPt.Y = tmp(0).Y
-                obj.MouseBtns = e.Button
-                RaiseEvent GridClick(Me, obj)
-            ElseIf strRow >= 0 And strCol >= 0 AndAlso Not m_notation.NotationVisibilty(strRow, strCol) Then
+        If (Not m_notation.PointOverAvticeText(New PointF(e.X, e.Y), row, col)) Then
+            If (m_grid.PointInGird(worldPt(0))) Then
+                Dim args As New GridEventArgs()
+                args.MouseX = e.X
+                args.MouseY = e.Y
+                args.ScaledPt.X = worldPt(0).X
+                args.ScaledPt.Y = worldPt(0).Y
+                args.MouseBtns = e.Button
+                RaiseEvent GridClick(Me, args)
+            ElseIf row >= 0 And col >= 0 AndAlso Not m_notation.NotationVisibilty(row, col) Then
                 Exit Sub
             End If
         Else
-            Dim obj As New NotationEventArgs()
-            obj.Row = strRow
-            obj.Col = strCol
+            Dim args As New NotationEventArgs()
+            args.Row = row
+            args.Col = col
             ' Only the world X and Y of the click are filled into ScaledRect. Its width and
             ' height are left as NotationEventArgs sets them.
-            obj.ScaledRect.X = tmp(0).X
-            obj.ScaledRect.Y = tmp(0).Y
-            obj.MouseX = e.X
-            obj.MouseY = e.Y
-            obj.MouseBtns = e.Button
-            RaiseEvent NotationClick(Me, obj)
+            args.ScaledRect.X = worldPt(0).X
+            args.ScaledRect.Y = worldPt(0).Y
+            args.MouseX = e.X
+            args.MouseY = e.Y
+            args.MouseBtns = e.Button
+            RaiseEvent NotationClick(Me, args)
         End If
     End Sub
 
@@ -776,27 +776,27 @@ Public Class GPCartGrid
         ' or more. Otherwise a mouse-down raises no event at all, even inside the grid.
         If Not m_trace Is Nothing AndAlso m_trace.ActiveGate >= 0 Then
             ' it is possible to active click either of the side of the activated gate
-            Dim tmp(0) As PointF
+            Dim worldPt(0) As PointF
             Dim m As Matrix
-            tmp(0).X = e.X
-            tmp(0).Y = e.Y
+            worldPt(0).X = e.X
+            worldPt(0).Y = e.Y
 
             ' map it the device coordinate to world coordinate
             m = DeviceScaling(ClientRectangle, m_grid, m_border)
-            m.TransformPoints(tmp)
+            m.TransformPoints(worldPt)
             m.Dispose()
 
             ' set the active side of the trace
-            m_trace.GateActiveSide(m_trace.ActiveGate) = m_trace.ClosestSide(m_trace.ActiveGate, tmp(0).X)
+            m_trace.GateActiveSide(m_trace.ActiveGate) = m_trace.ClosestSide(m_trace.ActiveGate, worldPt(0).X)
 
-            If (m_grid.PointInGird(tmp(0))) Then
-                Dim obj As New GridEventArgs()
-                obj.MouseX = e.X
-                obj.MouseY = e.Y
-                obj.ScaledPt.X = tmp(0).X
-                obj.ScaledPt.Y = tmp(0).Y
-                obj.MouseBtns = e.Button
-                RaiseEvent GridMouseDn(Me, obj)
+            If (m_grid.PointInGird(worldPt(0))) Then
+                Dim args As New GridEventArgs()
+                args.MouseX = e.X
+                args.MouseY = e.Y
+                args.ScaledPt.X = worldPt(0).X
+                args.ScaledPt.Y = worldPt(0).Y
+                args.MouseBtns = e.Button
+                RaiseEvent GridMouseDn(Me, args)
             End If
         End If
     End Sub
@@ -805,54 +805,54 @@ Public Class GPCartGrid
 
         ' The cursor changes only over labels that are both click-enabled and visible.
         ' Everywhere else it goes back to m_NormalCursor.
-        Dim strRow, strCol As Integer
+        Dim row, col As Integer
         'create the matix for mapping from device to world
-        Dim tmp(0) As PointF
+        Dim worldPt(0) As PointF
         ' determine if the cursor is over anactive notation area
         ' and set a new curson if we are
-        If (m_notation.PointOverAvticeText(New PointF(e.X, e.Y), strRow, strCol) AndAlso _
-            m_notation.NotationVisibilty(strRow, strCol)) Then
+        If (m_notation.PointOverAvticeText(New PointF(e.X, e.Y), row, col) AndAlso _
+            m_notation.NotationVisibilty(row, col)) Then
             Cursor = m_ActiveAreaCursor
         Else
             Cursor = m_NormalCursor
         End If
-        tmp(0).X = e.X
-        tmp(0).Y = e.Y
+        worldPt(0).X = e.X
+        worldPt(0).Y = e.Y
         ' map it to world
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
-        m.TransformPoints(tmp)
+        m.TransformPoints(worldPt)
         m.Dispose()
         ' Unlike the cursor test, GridMouseMove fires only while the mapped point is inside
         ' the grid.
-        If (m_grid.PointInGird(tmp(0))) Then
-            Dim obj As New GridEventArgs()
-            obj.MouseX = e.X
-            obj.MouseY = e.Y
-            obj.ScaledPt.X = tmp(0).X
-            obj.ScaledPt.Y = tmp(0).Y
-            obj.MouseBtns = e.Button
-            RaiseEvent GridMouseMove(Me, obj)
+        If (m_grid.PointInGird(worldPt(0))) Then
+            Dim args As New GridEventArgs()
+            args.MouseX = e.X
+            args.MouseY = e.Y
+            args.ScaledPt.X = worldPt(0).X
+            args.ScaledPt.Y = worldPt(0).Y
+            args.MouseBtns = e.Button
+            RaiseEvent GridMouseMove(Me, args)
         End If
     End Sub
 
     Private Sub GPCartGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
 
-        Dim tmp(0) As PointF
-        tmp(0).X = e.X
-        tmp(0).Y = e.Y
+        Dim worldPt(0) As PointF
+        worldPt(0).X = e.X
+        worldPt(0).Y = e.Y
 
         ' map it to world
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
-        m.TransformPoints(tmp)
+        m.TransformPoints(worldPt)
         m.Dispose()
-        If (m_grid.PointInGird(tmp(0))) Then
-            Dim obj As New GridEventArgs()
-            obj.MouseX = e.X
-            obj.MouseY = e.Y
-            obj.ScaledPt.X = tmp(0).X
-            obj.ScaledPt.Y = tmp(0).Y
-            obj.MouseBtns = e.Button
-            RaiseEvent GridMouseUp(Me, obj)
+        If (m_grid.PointInGird(worldPt(0))) Then
+            Dim args As New GridEventArgs()
+            args.MouseX = e.X
+            args.MouseY = e.Y
+            args.ScaledPt.X = worldPt(0).X
+            args.ScaledPt.Y = worldPt(0).Y
+            args.MouseBtns = e.Button
+            RaiseEvent GridMouseUp(Me, args)
         End If
     End Sub
 

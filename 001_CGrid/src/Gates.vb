@@ -525,9 +525,9 @@ Public Class Gates
     ''' nothing and leaves the gate's positions unchanged.
     ''' </summary>
     Public Sub PaintGate(ByVal idx As Integer, ByVal tr As Trace, ByVal g As System.Drawing.Graphics, ByVal grid As GridDefinition)
-        Dim posInd, negInd As Integer
-        posInd = -1
-        negInd = -1
+        Dim sideAIdx, sideBIdx As Integer
+        sideAIdx = -1
+        sideBIdx = -1
         Dim fnt As System.Drawing.Font
         Dim brush As System.Drawing.SolidBrush
         Dim style As FontStyle
@@ -545,14 +545,14 @@ Public Class Gates
 
             If ValidGateIndex(idx) AndAlso IsVisible(idx, grid) Then
                 brush = New System.Drawing.SolidBrush(m_txtColor)
-                posInd = IndexOfClosestX(m_gates(idx).SideA, tr)
-                negInd = IndexOfClosestX(m_gates(idx).SideB, tr)
+                sideAIdx = IndexOfClosestX(m_gates(idx).SideA, tr)
+                sideBIdx = IndexOfClosestX(m_gates(idx).SideB, tr)
 
                 ' Painting snaps both sides to the X of their nearest trace points and stores the
                 ' result. Positions read after a paint are these snapped values, not the ones that
                 ' were set.
-                m_gates(idx).SideA = tr.Pt(posInd).X
-                m_gates(idx).SideB = tr.Pt(negInd).X
+                m_gates(idx).SideA = tr.Pt(sideAIdx).X
+                m_gates(idx).SideB = tr.Pt(sideBIdx).X
                 style = CType(IIf(Me.GateNotationOn, IIf(m_gates(idx).GateActv, FontStyle.Underline, FontStyle.Regular), FontStyle.Regular), FontStyle)
                 If m_gates(idx).GateActv Then
                     ' For each size setting, the active gate's font is 2 points larger than an

@@ -67,8 +67,8 @@ Module Gbl
     ' coordinates to the form/user coordinates so that the grid is centered on the form and
     ' includes a border which scales with the form
     Public Function WorldScaling(ByVal drawingRect As System.Drawing.RectangleF, ByVal grdDef As CGrid.GridDefinition, ByVal bdrDef As CGrid.BorderDefinition) As System.Drawing.Drawing2D.Matrix
-        ' the 2x2 local matrix and the 2 offsets x and y, which make up a 3x3 local matrix m_lp
-        Dim m_lp As New System.Drawing.Drawing2D.Matrix
+        ' the 2x2 local matrix and the 2 offsets x and y, which make up a 3x3 local matrix worldMatrix
+        Dim worldMatrix As New System.Drawing.Drawing2D.Matrix
         Dim scaleX, scaleY As Single
         Dim offsetX, offsetY As Single
 
@@ -77,10 +77,10 @@ Module Gbl
         offsetX = 0.0
         offsetY = 0.0
 
-        ' set the scale parameters in m_lp
+        ' set the scale parameters in worldMatrix
         scaleX = drawingRect.Width * (1 - bdrDef.DynamicBorders(Gbl.SIDES.LEFT) - bdrDef.DynamicBorders(Gbl.SIDES.RIGHT)) / (grdDef.GridBoundary(Gbl.SIDES.RIGHT) - grdDef.GridBoundary(Gbl.SIDES.LEFT))
         scaleY = drawingRect.Height * (1 - bdrDef.DynamicBorders(Gbl.SIDES.TOP) - bdrDef.DynamicBorders(Gbl.SIDES.BOTTOM)) / (grdDef.GridBoundary(Gbl.SIDES.BOTTOM) - grdDef.GridBoundary(Gbl.SIDES.TOP))
-        m_lp.Scale(scaleX, scaleY, Drawing2D.MatrixOrder.Append)
+        worldMatrix.Scale(scaleX, scaleY, Drawing2D.MatrixOrder.Append)
 
         ' calculate and set the translation offsets
         offsetX = drawingRect.Width * bdrDef.DynamicBorders(Gbl.SIDES.LEFT) + (-scaleX) * grdDef.GridBoundary(Gbl.SIDES.LEFT)
@@ -88,8 +88,8 @@ Module Gbl
         ' The translation is appended after the scale, so points are scaled first and then
         ' shifted. OffsetX = 500 * 0.1 - 4 * 0 = 50 maps grid 0 to 50 and grid 100 to 450. The X
         ' and Y of drawingRect are not used.
-        m_lp.Translate(offsetX, offsetY, Drawing2D.MatrixOrder.Append)
-        Return m_lp
+        worldMatrix.Translate(offsetX, offsetY, Drawing2D.MatrixOrder.Append)
+        Return worldMatrix
     End Function
 
     ''' <summary>

@@ -127,26 +127,26 @@ Public Class GridDefinition
   ' -----  Grid Rendering -----
   ' ---------------------------
   Friend Sub DrawGrid(ByRef g As Graphics, ByRef pn As Pen)
-    Dim g1 As New GraphicsPath
+    Dim gridPath As New GraphicsPath
     Dim line_num As Integer
     Dim x1, x2, y1, y2 As Single
     ' N divisions produce N + 1 lines, including both edges; 10 divisions give 11 vertical lines.
     ' Each line is its own figure, so the path does not join them.
     For line_num = 0 To m_HorzDiv
       VerticalGridLine(line_num, x1, y1, x2, y2)
-      g1.StartFigure()
-      g1.AddLine(New PointF(x1, y1), New PointF(x2, y2))
-      g1.CloseFigure()
+      gridPath.StartFigure()
+      gridPath.AddLine(New PointF(x1, y1), New PointF(x2, y2))
+      gridPath.CloseFigure()
     Next
     For line_num = 0 To m_VertDiv
       HorizontalGridLine(line_num, x1, y1, x2, y2)
-      g1.StartFigure()
-      g1.AddLine(New PointF(x1, y1), New PointF(x2, y2))
-      g1.CloseFigure()
+      gridPath.StartFigure()
+      gridPath.AddLine(New PointF(x1, y1), New PointF(x2, y2))
+      gridPath.CloseFigure()
     Next
-    g1.CloseAllFigures()
-    g.DrawPath(pn, g1)
-    g1.Dispose()
+    gridPath.CloseAllFigures()
+    g.DrawPath(pn, gridPath)
+    gridPath.Dispose()
   End Sub
 
   ' ---------------------------------------------

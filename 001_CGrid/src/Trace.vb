@@ -944,7 +944,7 @@ Public Class Trace
    Public Sub CopyNewTraceData(ByVal pts() As PointF)
       Dim idx As Integer = -1
       Dim i As Integer
-      Dim gateByIndexX As Single()
+      Dim gatePos As Single()
 
       ' An empty array is ignored and the previous data stays.
       If pts.Length = 0 Then Exit Sub
@@ -986,12 +986,12 @@ Public Class Trace
          ' Only a gate that is on is snapped. Each side within the new data's X range moves to the
          ' X of its nearest data point; a side outside it keeps its place.
          If (m_gates.GateState(i) = Gates.GATE_STATES.OFF) Then Continue For
-         gateByIndexX = m_gates.GatePosition(i)
+         gatePos = m_gates.GatePosition(i)
          For side As Integer = 0 To 1
-            If WithinX(gateByIndexX(side)) Then _
-               gateByIndexX(side) = m_trace(Gates.IndexOfClosestX(gateByIndexX(side), Me)).X
+            If WithinX(gatePos(side)) Then _
+               gatePos(side) = m_trace(Gates.IndexOfClosestX(gatePos(side), Me)).X
          Next side
-         m_gates.GatePosition(i) = gateByIndexX
+         m_gates.GatePosition(i) = gatePos
       Next i
    End Sub
 
