@@ -3,8 +3,8 @@
 ''' </summary>
 Public Class BorderDefinition
 #Region "VARIABLES"
-    ' DEAFULT VALUES
-    Private Const DEFALUT_BORDER As Single = 0
+    ' DEFAULT VALUES
+    Private Const DEFAULT_BORDER As Single = 0
     Public Const MAX_BORDER As Single = 0.25
     Public Const MIN_BORDER As Single = 0
 
@@ -150,7 +150,7 @@ Public Class BorderDefinition
     Public Sub New()
         Dim eachBorder As Integer
         For eachBorder = Gbl.SIDES.FIRST_SIDE To Gbl.SIDES.LAST_SIDE
-            m_Borders(eachBorder) = DEFALUT_BORDER
+            m_Borders(eachBorder) = DEFAULT_BORDER
         Next
     End Sub
     ''' <summary>

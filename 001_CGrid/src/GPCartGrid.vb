@@ -227,7 +227,7 @@ Public Class GPCartGrid
     End Property
 
     <Description("Sets the minimum border as a fraction of the control's width and height (left, top, right, bottom)."), Category("Layout")> _
-    Public Property DynamiceBorders() As Boolean
+    Public Property DynamicBorders() As Boolean
         Get
             Return (m_DynamicBordersEnabled)
         End Get
@@ -416,10 +416,10 @@ Public Class GPCartGrid
 
     Public Property NotationVisibility(ByVal row As Integer, ByVal col As Integer) As Boolean
         Get
-            Return (m_notation.NotationVisibilty(row, col))
+            Return (m_notation.NotationVisibility(row, col))
         End Get
         Set(ByVal Value As Boolean)
-            m_notation.NotationVisibilty(row, col) = Value
+            m_notation.NotationVisibility(row, col) = Value
         End Set
     End Property
 
@@ -679,11 +679,11 @@ Public Class GPCartGrid
 
     '#### NotationMapping ####
     Public Sub SetNotationVisibility(ByVal row As Integer, ByVal col As Integer, ByVal visible As Boolean)
-        m_notation.NotationVisibilty(row, col) = visible
+        m_notation.NotationVisibility(row, col) = visible
     End Sub
 
     Public Function GetNotationVisibility(ByVal row As Integer, ByVal col As Integer) As Boolean
-        Return (m_notation.NotationVisibilty(row, col))
+        Return (m_notation.NotationVisibility(row, col))
     End Function
 
     Public Sub SetNotationText(ByVal row As Integer, ByVal col As Integer, ByVal text As String)
@@ -743,8 +743,8 @@ Public Class GPCartGrid
         ' The label test runs first and uses device pixels, so a clickable label that overlaps
         ' the grid raises NotationClick and never GridClick. The grid test uses the mapped
         ' world point.
-        If (Not m_notation.PointOverAvticeText(New PointF(e.X, e.Y), row, col)) Then
-            If (m_grid.PointInGird(worldPt(0))) Then
+        If (Not m_notation.PointOverActiveText(New PointF(e.X, e.Y), row, col)) Then
+            If (m_grid.PointInGrid(worldPt(0))) Then
                 Dim args As New GridEventArgs()
                 args.MouseX = e.X
                 args.MouseY = e.Y
@@ -752,7 +752,7 @@ Public Class GPCartGrid
                 args.ScaledPt.Y = worldPt(0).Y
                 args.MouseBtns = e.Button
                 RaiseEvent GridClick(Me, args)
-            ElseIf row >= 0 And col >= 0 AndAlso Not m_notation.NotationVisibilty(row, col) Then
+            ElseIf row >= 0 And col >= 0 AndAlso Not m_notation.NotationVisibility(row, col) Then
                 Exit Sub
             End If
         Else
@@ -789,7 +789,7 @@ Public Class GPCartGrid
             ' set the active side of the trace
             m_trace.GateActiveSide(m_trace.ActiveGate) = m_trace.ClosestSide(m_trace.ActiveGate, worldPt(0).X)
 
-            If (m_grid.PointInGird(worldPt(0))) Then
+            If (m_grid.PointInGrid(worldPt(0))) Then
                 Dim args As New GridEventArgs()
                 args.MouseX = e.X
                 args.MouseY = e.Y
@@ -810,8 +810,8 @@ Public Class GPCartGrid
         Dim worldPt(0) As PointF
         ' determine if the cursor is over anactive notation area
         ' and set a new curson if we are
-        If (m_notation.PointOverAvticeText(New PointF(e.X, e.Y), row, col) AndAlso _
-            m_notation.NotationVisibilty(row, col)) Then
+        If (m_notation.PointOverActiveText(New PointF(e.X, e.Y), row, col) AndAlso _
+            m_notation.NotationVisibility(row, col)) Then
             Cursor = m_ActiveAreaCursor
         Else
             Cursor = m_NormalCursor
@@ -824,7 +824,7 @@ Public Class GPCartGrid
         m.Dispose()
         ' Unlike the cursor test, GridMouseMove fires only while the mapped point is inside
         ' the grid.
-        If (m_grid.PointInGird(worldPt(0))) Then
+        If (m_grid.PointInGrid(worldPt(0))) Then
             Dim args As New GridEventArgs()
             args.MouseX = e.X
             args.MouseY = e.Y
@@ -845,7 +845,7 @@ Public Class GPCartGrid
         Dim m As Matrix = DeviceScaling(ClientRectangle, m_grid, m_border)
         m.TransformPoints(worldPt)
         m.Dispose()
-        If (m_grid.PointInGird(worldPt(0))) Then
+        If (m_grid.PointInGrid(worldPt(0))) Then
             Dim args As New GridEventArgs()
             args.MouseX = e.X
             args.MouseY = e.Y
@@ -859,7 +859,7 @@ Public Class GPCartGrid
     ''''''''' the main method for drawing on the device '''''''''''''
     Private Sub GPCartGrid_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim g As Graphics = e.Graphics
-        Dim gridFont As Font = New Font(GridFontName, GridFontSize, m_notation.FontSyle)
+        Dim gridFont As Font = New Font(GridFontName, GridFontSize, m_notation.FontStyle)
         Dim p As Pen = New Pen(m_grid.GridColor, -1)
         Dim br As Brush = New SolidBrush(m_notation.FontColor)
         Dim state As GraphicsState = g.Save()

@@ -187,7 +187,7 @@ Public Class Gates
     ''' Returns -1 for an invalid index or when the active side is neither SIDEA nor SIDEB. A write
     ''' in those cases changes nothing.
     ''' </summary>
-    Public Property PositionfActiveSide(ByVal idx) As Single
+    Public Property PositionOfActiveSide(ByVal idx) As Single
         Get
             If ValidGateIndex(CInt(idx)) Then
                 If (m_gates(CInt(idx)).ActiveSide = GPCartGrid.GateSide.SIDEA) Then
@@ -236,7 +236,7 @@ Public Class Gates
     End Property
 
     ''' <summary>
-    ''' Any active side other than SIDEA, NONE included, reads and writes SideB. PositionfActiveSide
+    ''' Any active side other than SIDEA, NONE included, reads and writes SideB. PositionOfActiveSide
     ''' treats NONE as no side instead.
     ''' </summary>
     Public Property ActiveSidePos(ByVal idx As Integer) As Single

@@ -152,7 +152,7 @@ Public Class GridDefinition
   ' ---------------------------------------------
   ' -----  Determine if point is in rectangle  -----
   ' ---------------------------------------------
-  Public Function PointInGird(ByVal pt As PointF) As Boolean
+  Public Function PointInGrid(ByVal pt As PointF) As Boolean
     If Gbl.Between(pt.X, m_GridBoundary(0), m_GridBoundary(2)) AndAlso _
        Gbl.Between(pt.Y, m_GridBoundary(1), m_GridBoundary(3)) Then
       Return (True)

@@ -53,7 +53,7 @@ Public Class Markers
     Dim DeltaMkr As PointF
     Dim MkrStyle As GPCartGrid.MkrStyles
     Dim MkrSize As MkrSizes
-    Dim MrkActv As Boolean    ' Note there is an associated plot global active marker
+    Dim MkrActv As Boolean    ' Note there is an associated plot global active marker
   End Structure
 
 #End Region
@@ -285,7 +285,7 @@ Public Class Markers
       ' Returns the lowest active index, or -1 when no marker is active.
       Dim idx As Integer
       For idx = FIRST_MKR To LAST_MKR
-        If m_mkrs(idx).MrkActv Then Return idx
+        If m_mkrs(idx).MkrActv Then Return idx
       Next
       Return -1
     End Get
@@ -294,10 +294,10 @@ Public Class Markers
       ' value, such as -1, leaves no marker active.
       Dim idxMkr As Integer
       For idxMkr = FIRST_MKR To LAST_MKR
-        m_mkrs(idxMkr).MrkActv = False
+        m_mkrs(idxMkr).MkrActv = False
       Next
       If ValidMkrIndex(Value) Then
-        m_mkrs(Value).MrkActv = True
+        m_mkrs(Value).MkrActv = True
       End If
     End Set
   End Property
@@ -660,7 +660,7 @@ Public Class Markers
     If m_mkrNotationOn Then
       DrawNormalMarkerNotation(idx, g, fnt, br, xUnit, yUnit, 1)
       If m_mkrs(idx).MkrState = MkrStates.DELTA Then DrawDeltaMarkerNotation(idx, g, fnt, br, xUnit, yUnit, 1)
-    ElseIf m_mkrs(idx).MrkActv Then
+    ElseIf m_mkrs(idx).MkrActv Then
       DrawAsterisk(idx, g, fnt, br, xUnit, yUnit, 1)
       If m_mkrs(idx).MkrState = MkrStates.DELTA Then DrawDeltaAsterisk(idx, g, fnt, br, xUnit, yUnit, 1)
     End If

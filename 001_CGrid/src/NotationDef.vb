@@ -72,7 +72,7 @@ Public Class NotationDef
 
     End Property
 
-    Public Property FontSyle() As FontStyle
+    Public Property FontStyle() As FontStyle
 
         Get
             Return m_FontStyle
@@ -123,7 +123,7 @@ Public Class NotationDef
 
     End Property
 
-    Public Property NotationVisibilty(ByVal row, ByVal col) As Boolean
+    Public Property NotationVisibility(ByVal row, ByVal col) As Boolean
 
         Get
             Return m_Notation(row, col).Visible
@@ -169,7 +169,7 @@ Public Class NotationDef
         Dim ret_sz(1) As Single
 
         ' Each of the 25 regions is measured with a font built from FontName, FontSize and
-        ' FontSyle, against ClientRect.
+        ' FontStyle, against ClientRect.
         For iRow = 0 To NUM_ROWS - 1
             For iCol = 0 To NUM_COLS - 1
                 Dim sz As SizeF = m_Notation(iRow, iCol).TextSize(g, lcl_fnt, m_ClientRect)
@@ -347,7 +347,7 @@ Public Class NotationDef
 
     End Sub
 
-    Public Function PointInAvticeCell(ByVal pt As PointF, ByRef Row As Integer, ByRef Col As Integer) As Boolean
+    Public Function PointInActiveCell(ByVal pt As PointF, ByRef Row As Integer, ByRef Col As Integer) As Boolean
 
         Dim iRow As Integer
         Dim iCol As Integer
@@ -376,7 +376,7 @@ Public Class NotationDef
 
     End Function
 
-    Public Function PointOverAvticeText(ByVal pt As PointF, ByRef Row As Integer, ByRef Col As Integer) As Boolean
+    Public Function PointOverActiveText(ByVal pt As PointF, ByRef Row As Integer, ByRef Col As Integer) As Boolean
 
         Dim iRow As Integer
         Dim iCol As Integer
@@ -389,7 +389,7 @@ Public Class NotationDef
                         Col = iCol
                         Return True
                     End If
-                    ' As in PointInAvticeCell, this leaves the current row only, not the whole
+                    ' As in PointInActiveCell, this leaves the current row only, not the whole
                     ' search.
                     Exit For
                 End If

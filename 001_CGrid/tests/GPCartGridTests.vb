@@ -128,7 +128,7 @@ Public Class GPCartGridTests
         g.Render()
         Assert.Equal(125, g.GridDisplayCoordinatesPxl.X)
 
-        g.DynamiceBorders = False
+        g.DynamicBorders = False
         g.Render()
         Assert.Equal(New Rectangle(25, 15, 450, 270), g.GridDisplayCoordinatesPxl)
     End Sub
