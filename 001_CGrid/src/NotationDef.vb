@@ -411,7 +411,7 @@ Public Class NotationDef
                 m_Notation(iRow, iCol) = New NotationCell
                 ' Each region starts with a single space rather than Nothing, so the Text.Length
                 ' checks in PaintNotation work before any text is set.
-                m_Notation(iRow, iCol).Text = " "
+                m_Notation(iRow, iCol).Text = Gbl.DUMMY_TEXT
                 ' Each region stores its own row and column.
                 m_Notation(iRow, iCol).Row = iRow
                 m_Notation(iRow, iCol).Col = iCol

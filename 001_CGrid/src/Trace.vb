@@ -35,7 +35,7 @@ Public Class Trace
    ''' This is the minimum rise and fall in Y units that both peak searches need before they count a
    ''' peak.
    ''' </summary>
-   Private m_pkExcursionCrit As Double = 3.0
+   Private m_pkExcursionCrit As Double = DEFAULT_PK_EXCURSION_CRIT
 
    Public Function MarkerIsVisible(ByVal idx As Integer, ByVal grid As GridDefinition) As Boolean
       Return m_mkrs.IsVisible(idx, grid)
