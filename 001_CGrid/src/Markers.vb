@@ -103,6 +103,7 @@ Public Class Markers
   ' -----------------------------------
   ' -----  Medium Marker Per SOM  -----
   ' -----------------------------------
+  Dim m_mkrSizeSet As Boolean
   Private m_mediumMkrSize As SizeF
 
 #End Region
