@@ -955,7 +955,7 @@ Public Class GPCartGrid
     End Sub
     Public Sub HighlightedRectangle(ByVal IsVisible As Boolean, ByVal Opacity As Integer, _
                                     ByVal color As Color, ByVal rect As RectangleF)
-        Dim dvcRect(1) As PointF, mDevice As Matrix
+        Dim corners(1) As PointF, mDevice As Matrix
         ' The mapping is built from the current ClientRectangle, so the pixel rectangle is
         ' read against the control's size at the time of this call. After that the stored
         ' rectangle stays in world units.
@@ -965,19 +965,19 @@ Public Class GPCartGrid
         ' within 0..100.
         m_highLightOpacity = Opacity
         m_highLightColor = color
-        dvcRect(0).X = rect.X
-        dvcRect(0).Y = rect.Y
-        dvcRect(1).X = rect.X + rect.Width
-        dvcRect(1).Y = rect.Y + rect.Height
-        mDevice.TransformPoints(dvcRect)
+        corners(0).X = rect.X
+        corners(0).Y = rect.Y
+        corners(1).X = rect.X + rect.Width
+        corners(1).Y = rect.Y + rect.Height
+        mDevice.TransformPoints(corners)
         mDevice.Dispose()
-        m_highLightRect.X = dvcRect(0).X
+        m_highLightRect.X = corners(0).X
         ' The origin takes the Y of the second mapped corner, and the height is the first Y
         ' minus the second Y. The height comes out positive only when the device-to-world
         ' mapping turns the vertical axis over.
-        m_highLightRect.Y = dvcRect(1).Y
-        m_highLightRect.Width = dvcRect(1).X - dvcRect(0).X
-        m_highLightRect.Height = dvcRect(0).Y - dvcRect(1).Y
+        m_highLightRect.Y = corners(1).Y
+        m_highLightRect.Width = corners(1).X - corners(0).X
+        m_highLightRect.Height = corners(0).Y - corners(1).Y
     End Sub
 
     ' Highlighted scaled rectangle overlays

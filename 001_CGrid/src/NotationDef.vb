@@ -243,18 +243,18 @@ Public Class NotationDef
 
     Public Function ActiveRegionCnt() As Integer
 
-        Dim rc As Integer = 0
+        Dim count As Integer = 0
         Dim iCol As Integer
         Dim iRow As Integer
 
         For iRow = 0 To NUM_ROWS - 1
             For iCol = 0 To NUM_COLS - 1
                 ' Active is counted whether or not the region is Visible.
-                If (m_Notation(iRow, iCol).Active) Then rc = rc + 1
+                If (m_Notation(iRow, iCol).Active) Then count = count + 1
             Next iCol
         Next iRow
 
-        Return rc
+        Return count
 
     End Function
 
