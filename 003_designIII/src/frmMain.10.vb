@@ -363,7 +363,7 @@ Partial Public Class frmMain
         RefreshGrids()
     End Sub
 
-    Private Sub ToolStripButton15_Click(sender As Object, e As EventArgs)
+    Private Sub SelectDevice_Click(sender As Object, e As EventArgs)
         dlgSelectDeviceNew.Show()
     End Sub
 

@@ -132,12 +132,12 @@ Partial Public Class frmMain
 #Region "Pointer Mode"
 
     ''' <summary>
-    ''' The ToolStrip twins of mnuHiLite, mnuMkrs and mnuGates do what rbPointerMode_click does for
+    ''' The ToolStrip twins of mnuHiLite, mnuMkrs and mnuGates do what mnuPointerMode_Click does for
     ''' their twin.
     ''' </summary>
     Private Sub tsBtnPointerMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
             tsBtnHiLite.Click, tsBtnMkrs.Click, tsBtnGates.Click
-        rbPointerMode_click(If(sender Is tsBtnMkrs, mnuMkrs, If(sender Is tsBtnGates, mnuGates, mnuHiLite)), e)
+        mnuPointerMode_Click(If(sender Is tsBtnMkrs, mnuMkrs, If(sender Is tsBtnGates, mnuGates, mnuHiLite)), e)
     End Sub
 
     ''' <summary>

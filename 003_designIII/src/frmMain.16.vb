@@ -5,7 +5,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' The items of the gate drop-downs mnuGateMeasA to E, the toolbar version of
-    ''' tsmiRiseTime_Click. Each Tag is 100 * gate + MEAS. Gate Off (REALLY_OFF) switches the gate
+    ''' tsmiGateMeas_Click. Each Tag is 100 * gate + MEAS. Gate Off (REALLY_OFF) switches the gate
     ''' off. Every other item switches the gate on with that measurement and makes it the active
     ''' gate; No Measurement (OFF) leaves it on with none. A gate that was off starts at the centre
     ''' of the measure window (TurnGateOn).

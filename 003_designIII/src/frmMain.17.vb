@@ -141,7 +141,7 @@ Partial Public Class frmMain
     ''' A new power limit redraws the curve as a new CDF/CCDF/PDF choice does. InitializeComponent
     ''' already selects the limits while the CDF panel is still being made, so that waits for Load.
     ''' </summary>
-    Private Sub cboMinPower_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMinPower.SelectedIndexChanged, cboMaxPower.SelectedIndexChanged
+    Private Sub cboPowerLimit_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMinPower.SelectedIndexChanged, cboMaxPower.SelectedIndexChanged
         If Me.Created Then
             rbCDF_CheckedChanged(sender, e)
         End If

@@ -21,7 +21,7 @@ Partial Public Class frmMain
     ''' Zooms to a span given as a percent of the whole trace in the item's Tag, centred on the
     ''' current view.
     ''' </summary>
-    Private Sub mnuSpan1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpan1.Click, mnuSpan2.Click, mnuSpan5.Click, mnuSpan10.Click, mnuSpan15.Click, mnuSpan20.Click, mnuSpan25.Click, mnuSpan30.Click, _
+    Private Sub mnuSpan_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpan1.Click, mnuSpan2.Click, mnuSpan5.Click, mnuSpan10.Click, mnuSpan15.Click, mnuSpan20.Click, mnuSpan25.Click, mnuSpan30.Click, _
             ToolStripMenuItem29.Click, ToolStripMenuItem30.Click, ToolStripMenuItem31.Click, ToolStripMenuItem32.Click, ToolStripMenuItem33.Click, ToolStripMenuItem34.Click, ToolStripMenuItem35.Click, ToolStripMenuItem36.Click
 
         Dim smt As Long
@@ -112,7 +112,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub rbPointerMode_click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHiLite.Click, mnuMkrs.Click, mnuGates.Click
+    Private Sub mnuPointerMode_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHiLite.Click, mnuMkrs.Click, mnuGates.Click
         Dim mnu As DevComponents.DotNetBar.ButtonItem = DirectCast(sender, DevComponents.DotNetBar.ButtonItem)
 
         If ((mnu Is mnuHiLite) = True) Then
@@ -135,7 +135,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub WindowSize_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem1.Click
         Dim dlg As New dlgSize
         dlg._frmMain = Me
         dlg.Show()
@@ -152,7 +152,7 @@ Partial Public Class frmMain
 
 
 
-    Private Sub btnPanLeft_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles btnPanLeft.MouseDown, btnPanRight.MouseDown
+    Private Sub btnPan_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles btnPanLeft.MouseDown, btnPanRight.MouseDown
         Dim dbi As DevComponents.DotNetBar.ButtonItem = DirectCast(sender, DevComponents.DotNetBar.ButtonItem)
         If (m_hasMeasMutex = False) Then
             ' A Mutex counts each acquisition by its owner, so this flag stops a second press from
@@ -168,7 +168,7 @@ Partial Public Class frmMain
         tmrNudge.Enabled = True
     End Sub
 
-    Private Sub btnPanLeft_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles btnPanLeft.MouseUp, btnPanRight.MouseUp
+    Private Sub btnPan_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles btnPanLeft.MouseUp, btnPanRight.MouseUp
         tmrNudge.Enabled = False
         nudgeDir = 0
         If (m_hasMeasMutex = True) Then
@@ -754,7 +754,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub btnAllMarkersOff_Click1(ByVal sender As Object, ByVal e As EventArgs) Handles btnAllMarkersOff.Click
+    Private Sub btnAllMarkersOff_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAllMarkersOff.Click
         ' Each Off item is clicked so every marker goes through its own Off handler. The view is
         ' refreshed once afterwards.
         mnuMkr1Off.PerformClick()
@@ -765,7 +765,7 @@ Partial Public Class frmMain
         UpdateHighlightAndActiveMarkerNotation()
     End Sub
 
-    Private Sub btnAllGatesOff_Click1(ByVal sender As Object, ByVal e As EventArgs) Handles btnAllGatesOff.Click
+    Private Sub btnAllGatesOff_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAllGatesOff.Click
         ' Each gate is switched off through its own ReallyOff handler, then the view is refreshed
         ' once.
         mnuReallyOffA.PerformClick()

@@ -249,7 +249,7 @@ Partial Public Class frmMain
     End Sub
 #Region " MagicButton "
 
-    Private Sub DoitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowTraceLinear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' TEST CODE
         ' likely to be replaced with menu items on the main menu.
         ' Possibly logarithmic scale
@@ -451,7 +451,7 @@ Partial Public Class frmMain
 
 #End Region      ' cbo processingilter/Pole/sweeptime
 #Region "       Response Processing"
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuResponse.Click
+    Private Sub mnuResponse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuResponse.Click
         Dim dlgResp As New dlgResponse()
 
         tmrMeas.Enabled = False 'Stop the acquisition timer
@@ -828,7 +828,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' One handler serves all five gate buttons, and sender decides which gate becomes active.
     ''' </summary>
-    Private Sub mnuGateA_MouseDown(sender As Object, e As MouseEventArgs) Handles mnuGateA.MouseDown, mnuGateB.MouseDown, mnuGateC.MouseDown, mnuGateD.MouseDown, mnuGateE.MouseDown
+    Private Sub mnuGate_MouseDown(sender As Object, e As MouseEventArgs) Handles mnuGateA.MouseDown, mnuGateB.MouseDown, mnuGateC.MouseDown, mnuGateD.MouseDown, mnuGateE.MouseDown
         Dim gateButton As System.Windows.Forms.ToolStripButton = CType(sender, System.Windows.Forms.ToolStripButton)
 
         If gateButton.Equals(mnuGateA) Then
@@ -848,7 +848,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Pressing a gate's measurement button also makes that gate the active one.
     ''' </summary>
-    Private Sub mnuGateMeasA_MouseDown(sender As Object, e As MouseEventArgs) Handles mnuGateMeasA.MouseDown, mnuGateMeasB.MouseDown, mnuGateMeasC.MouseDown, mnuGateMeasD.MouseDown, mnuGateMeasE.MouseDown
+    Private Sub mnuGateMeas_MouseDown(sender As Object, e As MouseEventArgs) Handles mnuGateMeasA.MouseDown, mnuGateMeasB.MouseDown, mnuGateMeasC.MouseDown, mnuGateMeasD.MouseDown, mnuGateMeasE.MouseDown
 
 
         Dim gateMeasBtn As ToolStripDropDownButton = CType(sender, ToolStripDropDownButton)

@@ -8,7 +8,7 @@ Partial Public Class frmMain
     ''' Shared handler for every measurement choice. Each item's Tag must be an integer index into
     ''' newMnuIdxs, from 0 to 18, or CInt or the array lookup throws.
     ''' </summary>
-    Private Sub tsmiRiseTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiRiseTime.Click, tsmiFallTime.Click, tsmiPulseWidth.Click, tsmiPRT.Click, tsmiPRF.Click, tsmiDutyCycle.Click, tsmiPeakPower.Click, tsmiPulsePower.Click, tsmiDroop.Click, tsmiOverShoot.Click, tsmiAveragePower.Click, tsmiCrestFactor.Click, tsmiOff.Click, PowerSetToolStripMenuItem.Click, TimeFrequencySetToolStripMenuItem.Click, ToolStripMenuItem25.Click
+    Private Sub tsmiGateMeas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiRiseTime.Click, tsmiFallTime.Click, tsmiPulseWidth.Click, tsmiPRT.Click, tsmiPRF.Click, tsmiDutyCycle.Click, tsmiPeakPower.Click, tsmiPulsePower.Click, tsmiDroop.Click, tsmiOverShoot.Click, tsmiAveragePower.Click, tsmiCrestFactor.Click, tsmiOff.Click, PowerSetToolStripMenuItem.Click, TimeFrequencySetToolStripMenuItem.Click, ToolStripMenuItem25.Click
         Dim newMnuIdxs() As String = {"mnuOff", "mnuRT", "mnuFT", "mnuPW", "mnuPRT", "mnuFreq", "mnuDC", "mnuPlsPwr", "mnuPkPwr", _
              "mnuAvgPwr", "mnuCF", "mnuDroop", "mnuOS", "fill_one", "fill_two", "mnuReallyOff", "mnuPowerSet", "mnuTimeFreqSet", "mnuMixedSet"}
         Dim mnuItm As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
@@ -542,13 +542,13 @@ Partial Public Class frmMain
     Private Sub tsmiGrayTheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiGrayTheme.Click, tsmiGray.Click
         Call SetGrayTheme()
     End Sub
-    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click, mnuMkrsDefine.Click
+    Private Sub DefineMarkers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click, mnuMkrsDefine.Click
         Call DefineMkrs()
     End Sub
-    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click, mnuDefineGates.Click
+    Private Sub DefineGates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click, mnuDefineGates.Click
         Call DefineGates()
     End Sub
-    Private Sub ToolStripButton1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click, mnuGridFont.Click
+    Private Sub GridFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click, mnuGridFont.Click
         Call SetDisplayFont()
     End Sub
     Private Sub DisplayBackColorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisplayBackColorToolStripMenuItem.Click, mnuBackcolor.Click
@@ -583,7 +583,7 @@ Partial Public Class frmMain
     Private Sub DotNetBarManager1_DockTabClosing(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.DockTabClosingEventArgs) Handles DotNetBarManager1.DockTabClosing
         e.RemoveDockTab = False
     End Sub
-    Private Sub ToolStripButton6_Click_1(sender As Object, e As EventArgs) Handles ToolStripButton14.Click
+    Private Sub ShowPanels_Click(sender As Object, e As EventArgs) Handles ToolStripButton14.Click
         ' Layout stays suspended while bars and document items are made visible. The Finally block
         ' resumes layout even if a step throws.
         DotNetBarManager1.SuspendLayout = True

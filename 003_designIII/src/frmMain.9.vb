@@ -236,7 +236,7 @@ Partial Public Class frmMain
 #Region "CHANGE STATE CODE"
 
 #Region "TREEVIEW FONT"
-    Private Sub ToolStripButton6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton6.Click
+    Private Sub ResultsFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton6.Click
         SetTreeViewFont()
 
     End Sub
@@ -621,17 +621,17 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub ToolStripButton10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton10.Click
+    Private Sub About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton10.Click
         mnuAbout.PerformClick()
     End Sub
 
-    Private Sub ToolStripButton12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton12.Click, mnuExit.Click
+    Private Sub Exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton12.Click, mnuExit.Click
         Me.Close()
 
     End Sub
 
 
-    Private Sub ToolStripButton13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton13.Click, mnuSetAddress.Click
+    Private Sub SetAddress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton13.Click, mnuSetAddress.Click
         'Make an object of  the change address dialog
         Dim dlg As New dlgSetAddress
         Dim newAddr As Integer
