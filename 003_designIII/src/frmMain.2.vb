@@ -86,12 +86,12 @@ Partial Public Class frmMain
                                       DEFAULT_TRACE_LEN}
 
     ''' <summary>
-    ''' The 16 entries follow a 1-2-5 sequence. Slots 6 and 9 reuse DEFAULT_SWEP_TIME and
-    ''' DEFAULT_TRACE_LEN, so changing either constant also changes this table.
+    ''' The 16 entries follow a 1-2-5 sequence. Slot 6 reuses DEFAULT_SWEP_TIME, so changing that
+    ''' constant also changes this table.
     ''' </summary>
     Private sweepTime() As Long = {10, 20, 50, 100, _
                                    200, 500, DEFAULT_SWEP_TIME, 2000, _
-                                   5000, DEFAULT_TRACE_LEN, 20000, 50000, _
+                                   5000, 10000, 20000, 50000, _
                                    100000, 200000, 500000, 1000000}
 
     Private TraceDataChangedSinceLastPaint As Boolean = True

@@ -131,7 +131,7 @@ Partial Public Class frmMain
                     ' Child menu Tags use the same encoding as GateStateChanges: the gate's
                     ' hundred offset plus the measurement index. For gate C with measurement 5
                     ' that gives 300 + 5 = 305.
-                    Dim tmpIdx As Integer = HIGHLIGHT_RUN_INTERVAL + CInt(SRState(REG_INDEX).Gat(i).GatMeas)
+                    Dim tmpIdx As Integer = 100 + CInt(SRState(REG_INDEX).Gat(i).GatMeas)
                     GetChildMenu(mnuGateMeasA, tmpIdx).Checked = True
                     measA.Tag = SRState(REG_INDEX).Gat(i).GatMeas
                 Case 1
@@ -155,7 +155,7 @@ Partial Public Class frmMain
                 Case 4
                     mnuGateMeasE.Text = gateMeas(SRState(REG_INDEX).Gat(i).GatMeas)
                     UncheckChildMenus(mnuGateMeasE)
-                    Dim tmpIdx As Integer = HIGHLIGHT_IDLE_INTERVAL + CInt(SRState(REG_INDEX).Gat(i).GatMeas)
+                    Dim tmpIdx As Integer = 500 + CInt(SRState(REG_INDEX).Gat(i).GatMeas)
                     GetChildMenu(mnuGateMeasE, tmpIdx).Checked = True
                     measE.Tag = SRState(REG_INDEX).Gat(i).GatMeas
             End Select
@@ -916,7 +916,7 @@ Partial Public Class frmMain
 
         ' Each branch covers one block of a hundred, from gate A up to gate E. An Idx outside
         ' every block falls through and changes nothing.
-        If Idx >= HIGHLIGHT_RUN_INTERVAL And Idx <= 199 Then
+        If Idx >= 100 And Idx <= 199 Then
 
             mnuGateMeasA.Text = gateMeas(CInt(gateVal)) ' set menu to correct gate ID.
             UncheckChildMenus(mnuGateMeasA)
@@ -973,7 +973,7 @@ Partial Public Class frmMain
                 End If
                 ' else do nothing
             End If
-        ElseIf Idx >= HIGHLIGHT_IDLE_INTERVAL And Idx <= 599 Then
+        ElseIf Idx >= 500 And Idx <= 599 Then
             mnuGateMeasE.Text = gateMeas(CInt(gateVal)) ' set menu to correct gate ID.
             UncheckChildMenus(mnuGateMeasE)
             measE.Tag = gateVal

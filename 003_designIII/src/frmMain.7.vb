@@ -46,11 +46,11 @@ Partial Public Class frmMain
         ' item ends up checked. Reversing these two lines would clear the new check.
         UncheckChildMenus(cntxMnuGates)
         mnuItm.Checked = True
-        ' Encodes gate and menu index as gate * HIGHLIGHT_RUN_INTERVAL + Tag. For example, gate 3
+        ' Encodes gate and menu index as gate * 100 + Tag. For example, gate 3
         ' with Tag 5 gives 305. Sibling items in each gate drop-down must carry Tags in this same
         ' encoding, or none of them will match below. Tags must stay below 100, or one gate's code
         ' runs into the next gate's range.
-        gateRunMenu = CInt((ActiveGateIdx * HIGHLIGHT_RUN_INTERVAL) + CInt(mnuItm.Tag))
+        gateRunMenu = CInt((ActiveGateIdx * 100) + CInt(mnuItm.Tag))
         ' The second argument is True only when the clicked item is tsmiOff itself.
         GateStateChanges(gateRunMenu, mnuItm.Equals(tsmiOff))
 
@@ -234,9 +234,9 @@ Partial Public Class frmMain
         gridPanorama.NotationColor = Color.FromArgb(128, 255, 255)
         CdfDisplay1.FontColor = Color.FromArgb(128, 255, 255)
 
-        gridMeasure.GridColor = Color.FromArgb(0, HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL)
-        gridPanorama.GridColor = Color.FromArgb(0, HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL)
-        CdfDisplay1.GridColor = Color.FromArgb(0, HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL)
+        gridMeasure.GridColor = Color.FromArgb(0, 100, 100)
+        gridPanorama.GridColor = Color.FromArgb(0, 100, 100)
+        CdfDisplay1.GridColor = Color.FromArgb(0, 100, 100)
         gridPanorama.HighlightColor = Color.FromArgb(0, 200, 200)
         gridMeasure.HighlightColor = Color.FromArgb(0, 200, 200)
 
@@ -272,9 +272,9 @@ Partial Public Class frmMain
         gridPanorama.NotationColor = Color.FromArgb(255, 255, 255)
         CdfDisplay1.FontColor = Color.FromArgb(255, 255, 255)
 
-        gridMeasure.GridColor = Color.FromArgb(HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL)
-        gridPanorama.GridColor = Color.FromArgb(HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL)
-        CdfDisplay1.GridColor = Color.FromArgb(HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL, HIGHLIGHT_RUN_INTERVAL)
+        gridMeasure.GridColor = Color.FromArgb(100, 100, 100)
+        gridPanorama.GridColor = Color.FromArgb(100, 100, 100)
+        CdfDisplay1.GridColor = Color.FromArgb(100, 100, 100)
 
         gridPanorama.HighlightColor = Color.FromArgb(200, 200, 200)
         gridMeasure.HighlightColor = Color.FromArgb(200, 200, 200)
@@ -308,9 +308,9 @@ Partial Public Class frmMain
         gridPanorama.NotationColor = Color.FromArgb(255, 255, 0)
         CdfDisplay1.FontColor = Color.FromArgb(255, 255, 0)
 
-        gridMeasure.GridColor = Color.FromArgb(0, HIGHLIGHT_RUN_INTERVAL, 0)
-        gridPanorama.GridColor = Color.FromArgb(0, HIGHLIGHT_RUN_INTERVAL, 0)
-        CdfDisplay1.GridColor = Color.FromArgb(0, HIGHLIGHT_RUN_INTERVAL, 0)
+        gridMeasure.GridColor = Color.FromArgb(0, 100, 0)
+        gridPanorama.GridColor = Color.FromArgb(0, 100, 0)
+        CdfDisplay1.GridColor = Color.FromArgb(0, 100, 0)
         gridPanorama.HighlightColor = Color.FromArgb(0, 200, 0)
         gridMeasure.HighlightColor = Color.FromArgb(0, 200, 0)
 
@@ -345,9 +345,9 @@ Partial Public Class frmMain
         gridPanorama.NotationColor = Color.FromArgb(255, 128, 255)
         CdfDisplay1.FontColor = Color.FromArgb(255, 128, 255)
 
-        gridMeasure.GridColor = Color.FromArgb(HIGHLIGHT_RUN_INTERVAL, 0, HIGHLIGHT_RUN_INTERVAL)
-        gridPanorama.GridColor = Color.FromArgb(HIGHLIGHT_RUN_INTERVAL, 0, HIGHLIGHT_RUN_INTERVAL)
-        CdfDisplay1.GridColor = Color.FromArgb(HIGHLIGHT_RUN_INTERVAL, 0, HIGHLIGHT_RUN_INTERVAL)
+        gridMeasure.GridColor = Color.FromArgb(100, 0, 100)
+        gridPanorama.GridColor = Color.FromArgb(100, 0, 100)
+        CdfDisplay1.GridColor = Color.FromArgb(100, 0, 100)
         gridPanorama.HighlightColor = Color.FromArgb(200, 0, 200)
         gridMeasure.HighlightColor = Color.FromArgb(200, 0, 200)
 
