@@ -160,7 +160,7 @@ Partial Public Class frmMain
                 tsmiMrkrDelta.Checked = (st = CGrid.Markers.MkrStates.DELTA)
                 cntxMnuMarkers.Show(gridMeasure, e.Location)
             ElseIf mode = PTR_MODE.GATES Then
-                If m_idxActiveGate <> -1 Then
+                If m_idxActiveGate <> INVALID_GAT_IDX Then
                     Dim boxes() As ToolStripTextBox = {measA, measB, measC, measD, measE}
                     For Each item As ToolStripItem In cntxMnuGates.Items
                         If TypeOf item Is ToolStripMenuItem Then
@@ -179,7 +179,7 @@ Partial Public Class frmMain
             If mode = PTR_MODE.HI_LITE Then
                 rbrMeas.SetRef(x, gridRect.Y)
             Else
-                If mode = PTR_MODE.GATES And m_idxActiveGate <> -1 Then
+                If mode = PTR_MODE.GATES And m_idxActiveGate <> INVALID_GAT_IDX Then
                     Dim t As Single = gridMeasure.Device2WorldCoordinates(New PointF(x, e.Y)).X
                     Dim g As Integer = m_idxActiveGate - 1
                     If Math.Abs(gridMeasure.SidePos(g, CGrid.GPCartGrid.GateSide.LEFT) - t) <= Math.Abs(gridMeasure.SidePos(g, CGrid.GPCartGrid.GateSide.RIGHT) - t) Then
@@ -231,10 +231,10 @@ Partial Public Class frmMain
     Private Sub MoveToPointer(ByVal x As Integer, ByVal y As Integer)
         Dim t As Single = gridMeasure.Device2WorldCoordinates(New PointF(x, y)).X
 
-        If mode = PTR_MODE.MARKERS And m_idxActiveMarker <> -1 Then
+        If mode = PTR_MODE.MARKERS And m_idxActiveMarker <> INVALID_MKR_IDX Then
             MoveMarkerTo(m_idxActiveMarker, t)
             PaintTheTrace()
-        ElseIf mode = PTR_MODE.GATES And m_idxActiveGate <> -1 Then
+        ElseIf mode = PTR_MODE.GATES And m_idxActiveGate <> INVALID_GAT_IDX Then
             gridMeasure.ActiveSidePos(m_idxActiveGate - 1) = pts(IndexOfTime(t)).X
             PaintTheTrace()
         End If

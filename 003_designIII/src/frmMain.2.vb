@@ -125,10 +125,9 @@ Partial Public Class frmMain
 
     Dim subTraceStart As Int32 = 0
     ''' <summary>
-    ''' This stop value matches DEFAULT_TRACE_LEN, so the initial sub-trace spans the full default
-    ''' trace.
+    ''' The initial sub-trace spans the full default trace.
     ''' </summary>
-    Dim subTraceStop As Int32 = 10000
+    Dim subTraceStop As Int32 = DEFAULT_TRACE_LEN
 
     Dim threshold As Double = DEFAULT_THRESHOLD
     Dim thresholdstate As Boolean = True
@@ -143,8 +142,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private m_exitMeas As New ManualResetEvent(False)
 
-    Private m_idxActiveMarker As Int32 = -1
-    Private m_idxActiveGate As Int32 = -1
+    Private m_idxActiveMarker As Int32 = INVALID_MKR_IDX
+    Private m_idxActiveGate As Int32 = INVALID_GAT_IDX
     Private m_copyOfStateIn As New PulseMeasResult
 
     Private paintingTrace As Boolean = False

@@ -197,7 +197,7 @@ Partial Public Class frmMain
                 End If
 
                 ' Adding the measured drawing points to the Cumulative Pdf Ccdf array
-                If (CDF_CCDF_PDF_Cntr > 0) AndAlso (cdfDataSource <> 0) Then    ' Cannot just add to end of file as we have no way to remove the file in the middle
+                If (CDF_CCDF_PDF_Cntr > 0) AndAlso (cdfDataSource <> CDF_DATA_SOURCE.NONE) Then    ' Cannot just add to end of file as we have no way to remove the file in the middle
 
                     ' Add the measured data to the CDF -- we have required data 
 
@@ -408,7 +408,7 @@ Partial Public Class frmMain
 
                 ' Markers 0 to 4 are the five child nodes under Nodes(1). Each has three children:
                 ' absolute reading, delta relative reading and delta absolute reading.
-                For idx = 0 To 4
+                For idx = FIRST_MARKER_IDX To LAST_MARKER_IDX
                     ' Note: The length of the tag records is determined at initialization 
                     ' and may only change at initialize. This code assumes a tag length of 7 implied by the use
                     ' of 7 in Marker: Normal:
@@ -495,7 +495,7 @@ Partial Public Class frmMain
 
                 ' Gates 0 to 4 are the five child nodes under Nodes(2). Child 0 holds the reading,
                 ' child 1 the start and child 2 the end.
-                For IdxG = 0 To 4
+                For IdxG = FIRST_GATE_IDX To LAST_GATE_IDX
                     Dim Measx As Double = 0.0
                     Dim aMeas As MEAS = MEAS.OFF
                     ' Sort out the problems associated with a gate being turned off

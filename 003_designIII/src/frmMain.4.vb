@@ -102,14 +102,14 @@ Partial Public Class frmMain
             ' Returns -1 when no marker is on. Otherwise the index is 1-based, hence the -1 on the
             ' grid arrays.
             m_idxActiveMarker = ActiveMkrIdx()
-            If m_idxActiveMarker <> -1 Then 'marker  or delta marker is turned on
+            If m_idxActiveMarker <> INVALID_MKR_IDX Then 'marker  or delta marker is turned on
                 ' MarkerState 1 is a marker and 2 is a delta marker. Any other state shows the
                 ' markers-off text.
-                If 1 = gridMeasure.MarkerState(m_idxActiveMarker - 1) Then      'is marker active?
+                If CGrid.Markers.MkrStates.NORMAL = gridMeasure.MarkerState(m_idxActiveMarker - 1) Then      'is marker active?
                     Dim mkrPos As PointF = gridMeasure.MkrPos(m_idxActiveMarker - 1)
                     gridMeasure.NotationText(0, 1) = FmtMkrLoc(m_idxActiveMarker, mkrPos)
                     gridMeasure.MkrPos(m_idxActiveMarker - 1) = New PointF(mkrPos.X, mkrPos.Y)
-                ElseIf 2 = gridMeasure.MarkerState(m_idxActiveMarker - 1) Then  'is delta marker active?
+                ElseIf CGrid.Markers.MkrStates.DELTA = gridMeasure.MarkerState(m_idxActiveMarker - 1) Then  'is delta marker active?
                     Dim dltaRelPos As PointF = gridMeasure.DltaMkrRelPos(m_idxActiveMarker - 1)
                     gridMeasure.NotationText(0, 1) = FmtDltMkrLoc(m_idxActiveMarker, dltaRelPos)
                     With gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1)
@@ -127,7 +127,7 @@ Partial Public Class frmMain
             Dim v As Single
             Dim topText As String
             m_idxActiveGate = ActiveGateIdx()
-            If m_idxActiveGate <> -1 Then
+            If m_idxActiveGate <> INVALID_GAT_IDX Then
                 v = 0
                 topText = ""
                 GetGateMeasurement(m_idxActiveGate, v, tagMeas)
@@ -285,7 +285,7 @@ Partial Public Class frmMain
                 ' A tagMeas of zero keeps whatever NotationText(1, 1) already holds. Any other
                 ' value, including the INVALID and NOT_SET texts, is replaced with the gate name,
                 ' the text and the gate span.
-                If tagMeas <> 0 Then
+                If tagMeas <> MEAS.OFF Then
                     '
                     'one gate, one measurement is turned on
                     '

@@ -121,13 +121,13 @@ Partial Public Class frmMain
             SetPointerMode(PTR_MODE.MARKERS)
             ' -1 means no marker is active. Turning marker 1 on as Normal gives marker mode a
             ' marker to act on, and PerformClick runs the item's own Click handler.
-            If (m_idxActiveMarker = -1) Then
+            If (m_idxActiveMarker = INVALID_MKR_IDX) Then
                 mnuMkr1Nml.PerformClick()
             End If
         ElseIf ((mnu Is mnuGates) = True) Then
             SetPointerMode(PTR_MODE.GATES)
             ' In the same way, gate A is turned on when no gate is active.
-            If (m_idxActiveGate = -1) Then
+            If (m_idxActiveGate = INVALID_GAT_IDX) Then
                 SetGateButtonOn(mnuGateA)
                 TurnGateOn(1)
             End If
@@ -211,7 +211,7 @@ Partial Public Class frmMain
         gridMeasure.ActiveMkr = idx - 1
         m_idxActiveMarker = CType(btn.Tag, Long)
         ' The "*" prefix marks the active marker and is one of the conditions MarkerIsOn checks.
-        btn.Text = "*" & btn.Tag.ToString()
+        btn.Text = ACTIVE_MKR_IND & btn.Tag.ToString()
         SetPointerMode(PTR_MODE.MARKERS)
 
     End Sub
@@ -239,7 +239,7 @@ Partial Public Class frmMain
         ' The star was removed above, so this same marker is picked again if its Nml or Dlt item
         ' is still checked. The lowest-numbered marker that is still on becomes active. If none is
         ' on, m_idxActiveMarker keeps its value.
-        For i As Integer = 1 To 5
+        For i As Integer = 1 To MAX_MARKERS
             If (MarkerIsOn(i)) Then
                 m_idxActiveMarker = i
                 ActivateMarker(i)
@@ -254,7 +254,7 @@ Partial Public Class frmMain
         ' Any idx outside 1 to 5 gives False.
         Select Case idx
             Case 1
-                If Strings.Left(mnuMkr1.Text, 1) = "*" Then
+                If Strings.Left(mnuMkr1.Text, 1) = ACTIVE_MKR_IND Then
                     Return (True)
                 ElseIf (mnuMkr1Nml.Checked) Then
                     Return (True)
@@ -262,7 +262,7 @@ Partial Public Class frmMain
                     Return (True)
                 End If
             Case 2
-                If Strings.Left(mnuMkr2.Text, 1) = "*" Then
+                If Strings.Left(mnuMkr2.Text, 1) = ACTIVE_MKR_IND Then
                     Return (True)
                 ElseIf (mnuMkr2Nml.Checked) Then
                     Return (True)
@@ -270,7 +270,7 @@ Partial Public Class frmMain
                     Return (True)
                 End If
             Case 3
-                If Strings.Left(mnuMkr3.Text, 1) = "*" Then
+                If Strings.Left(mnuMkr3.Text, 1) = ACTIVE_MKR_IND Then
                     Return (True)
                 ElseIf (mnuMkr3Nml.Checked) Then
                     Return (True)
@@ -278,7 +278,7 @@ Partial Public Class frmMain
                     Return (True)
                 End If
             Case 4
-                If Strings.Left(mnuMkr4.Text, 1) = "*" Then
+                If Strings.Left(mnuMkr4.Text, 1) = ACTIVE_MKR_IND Then
                     Return (True)
                 ElseIf (mnuMkr4Nml.Checked) Then
                     Return (True)
@@ -286,7 +286,7 @@ Partial Public Class frmMain
                     Return (True)
                 End If
             Case 5
-                If Strings.Left(mnuMkr5.Text, 1) = "*" Then
+                If Strings.Left(mnuMkr5.Text, 1) = ACTIVE_MKR_IND Then
                     Return (True)
                 ElseIf (mnuMkr5Nml.Checked) Then
                     Return (True)
@@ -371,7 +371,7 @@ Partial Public Class frmMain
 
     Private Sub mnuMkr2Pk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkr2Pk.Click, tsmiMkrHighest.Click
 
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -399,7 +399,7 @@ Partial Public Class frmMain
 
     Private Sub mnuMkr2Min_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkr2Min.Click, tsmiMkrLowest.Click
 
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -427,7 +427,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuNxtPkHigher_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNxtPkHigher.Click, tsmiMkrNxtHighest.Click
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -481,7 +481,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuNxtPkLower_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNxtPkLower.Click, tsmiMkrNxtLowest.Click
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -536,7 +536,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub mnuMkr2Cntr_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkr2Cntr.Click, tsmiMrkrCntr.Click
 
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -593,7 +593,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuMkrNearestPkLeft_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkrNearestPkLeft.Click, tsmiMkrNxtLeft.Click
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -645,7 +645,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuMkrNearestPkRight_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMkrNearestPkRight.Click, tsmiMkrNxtRight.Click
-        If (m_idxActiveMarker = -1) Then
+        If (m_idxActiveMarker = INVALID_MKR_IDX) Then
             Exit Sub
         End If
 
@@ -782,7 +782,7 @@ Partial Public Class frmMain
 
         ' Indices outside 1 to 5 are ignored. A new gate starts with both edges at the middle of
         ' the measure grid's time span, for example 25 for a span of 0 to 50.
-        If (gateIdx > 0) And (gateIdx <= 5) Then
+        If (gateIdx > 0) And (gateIdx <= CGrid.Gates.MAX_GATES) Then
             mode = PTR_MODE.GATES
 
             pts(0) = gridMeasure.GridDefinitionTmAmp(0) + ((gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0)) / 2)
@@ -801,14 +801,14 @@ Partial Public Class frmMain
 
         Dim pts(1) As Single
 
-        If (gateIdx > 0) And (gateIdx <= 5) Then
+        If (gateIdx > 0) And (gateIdx <= CGrid.Gates.MAX_GATES) Then
             gridMeasure.GateOff(gateIdx - 1)
         End If
 
         ' Clearing the active gate makes the next switch to gate mode turn gate A on again. This
         ' check also runs for an index out of range.
         If (gateIdx = m_idxActiveGate) Then
-            m_idxActiveGate = -1
+            m_idxActiveGate = INVALID_GAT_IDX
         End If
 
     End Sub

@@ -247,7 +247,7 @@ Partial Public Class frmMain
         gridPanorama.FontSize = 9
         gridMeasure.FontName = DEFAULT_FONT_NAME
         gridMeasure.FontSize = 9
-        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 9.0)
+        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         tsmiBlueGreen.Checked = True
         ' The flag is set before RefreshGrids, so it is already raised when the grids redraw.
@@ -286,7 +286,7 @@ Partial Public Class frmMain
         gridPanorama.FontSize = 9
         gridMeasure.FontName = DEFAULT_FONT_NAME
         gridMeasure.FontSize = 9
-        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 9.0)
+        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         tsmiGrayTheme.Checked = True
         TraceDataChangedSinceLastPaint = True
@@ -321,7 +321,7 @@ Partial Public Class frmMain
         gridPanorama.FontSize = 9
         gridMeasure.FontName = DEFAULT_FONT_NAME
         gridMeasure.FontSize = 9
-        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 9.0)
+        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         tsmiGreen.Checked = True
         TraceDataChangedSinceLastPaint = True
@@ -358,7 +358,7 @@ Partial Public Class frmMain
         gridPanorama.FontSize = 9
         gridMeasure.FontName = DEFAULT_FONT_NAME
         gridMeasure.FontSize = 9
-        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 9.0)
+        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         tsmiMagenta.Checked = True
         TraceDataChangedSinceLastPaint = True
@@ -393,7 +393,7 @@ Partial Public Class frmMain
         gridPanorama.FontSize = 9
         gridMeasure.FontName = DEFAULT_FONT_NAME
         gridMeasure.FontSize = 9
-        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 9.0)
+        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         tsmiYellow.Checked = True
         TraceDataChangedSinceLastPaint = True
@@ -427,7 +427,7 @@ Partial Public Class frmMain
         gridPanorama.FontSize = 9
         gridMeasure.FontName = DEFAULT_FONT_NAME
         gridMeasure.FontSize = 9
-        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, 9.0)
+        CdfDisplay1.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         tsmiBlackWhite.Checked = True
         TraceDataChangedSinceLastPaint = True

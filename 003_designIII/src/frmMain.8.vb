@@ -164,7 +164,7 @@ Partial Public Class frmMain
             s = String.Format("DC = {0,8:F3} %", m_copyOfStateIn.TrDC * 100.0)
             If s <> tvResults.Nodes(0).Nodes(4).Text Then tvResults.Nodes(0).Nodes(4).Text = s
 
-            For ix As Integer = 0 To 4
+            For ix As Integer = FIRST_MARKER_IDX To LAST_MARKER_IDX
                 ' OFF is tested before visibility, so an off marker reads Off even when it is not
                 ' visible. Both cases reset the node and its three children to their bare Tag
                 ' labels.
@@ -270,7 +270,7 @@ Partial Public Class frmMain
             Next
 
 
-            For ix As Integer = 0 To 4  'For each Gate
+            For ix As Integer = FIRST_GATE_IDX To LAST_GATE_IDX  'For each Gate
 
                 Dim result As Double = 0
                 Dim measKind As MEAS = MEAS.OFF

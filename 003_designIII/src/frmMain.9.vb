@@ -64,7 +64,7 @@ Partial Public Class frmMain
                                 Handles rbCCDF.CheckedChanged, rbCDF.CheckedChanged, _
                                         rbPDF.CheckedChanged
         Dim scaleFactor As Single = 0.0
-        Dim resFctr As Single = 0.5
+        Dim resFctr As Single = DEFAULT_PDF_RES
         Dim strngLim As Single
         Dim endLim As Single
         Dim tr() As Drawing.PointF
@@ -100,7 +100,7 @@ Partial Public Class frmMain
 
             If rbCCDF.Checked Then
                 ' 2001 points, indices 0 to 2000.
-                ReDim tr(2000)
+                ReDim tr(LENGTH_OF_CDF_TRACE)
                 cboPDFRes.Enabled = False
                 lblPDFRes.Enabled = False
 
@@ -109,13 +109,13 @@ Partial Public Class frmMain
                 CdfDisplay1.DisplayMode = CDFDisplay.DISPLAY_MODE.CUMMULATIVE
 
             ElseIf rbCDF.Checked Then
-                ReDim tr(2000)
+                ReDim tr(LENGTH_OF_CDF_TRACE)
                 cboPDFRes.Enabled = False
                 lblPDFRes.Enabled = False
                 TraceCreator.CDF(tr, cdfPts, strngLim, endLim, scaleFactor)
                 CdfDisplay1.DisplayMode = CDFDisplay.DISPLAY_MODE.CUMMULATIVE
             ElseIf rbPDF.Checked Then
-                ReDim tr(2000)
+                ReDim tr(LENGTH_OF_PDF_TRACE)
                 cboPDFRes.Enabled = True
                 lblPDFRes.Enabled = True
                 ' Any text that CSng can't convert falls back to 0.5.
@@ -123,7 +123,7 @@ Partial Public Class frmMain
                     resFctr = CSng(cboPDFRes.Text)
 
                 Catch ex As Exception
-                    resFctr = 0.5
+                    resFctr = DEFAULT_PDF_RES
 
                 End Try
 
@@ -303,7 +303,7 @@ Partial Public Class frmMain
         If tsmiGridOff.Checked Then
             tsmiGridOff.PerformClick()
         End If
-        tvResults.Font = New Font(DEFAULT_FONT_NAME, 9)
+        tvResults.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
 
         If gridPanorama.HorizontalDivisions = 1 Then
             tsmiGridOff.PerformClick()
@@ -361,25 +361,25 @@ Partial Public Class frmMain
             .DlyVal = 0
             ' The Filter/Poles pair depends on blnFitlersOn: 1/0 without filters, 9/2 with them.
             If Not blnFitlersOn Then
-                .Filter = 1
+                .Filter = FLT_IDX.F_100K
                 .Poles = 0
             Else
-                .Filter = 9
+                .Filter = FLT_IDX.F_10M
                 .Poles = 2
             End If
-            .Freq = 1.0E+09
+            .Freq = DEFAULT_FREQ
             mnuReallyOffA.PerformClick()
             mnuReallyOffB.PerformClick()
             mnuReallyOffC.PerformClick()
             mnuReallyOffD.PerformClick()
             mnuReallyOffE.PerformClick()
             ' Assumes Gat and Mkr each hold at least five entries.
-            For gt As Integer = 0 To 4
+            For gt As Integer = FIRST_GATE_IDX To LAST_GATE_IDX
                 .Gat(gt).GatState = GATE_STATES.GS_OFF
             Next
 
             .MeasUnits = MEAS_UNITS.DBM
-            For mt As Integer = 0 To 4
+            For mt As Integer = FIRST_MARKER_IDX To LAST_MARKER_IDX
                 .Mkr(mt).MkrState = MkrStates.OFF
             Next
             .OffsetState = False
@@ -394,7 +394,7 @@ Partial Public Class frmMain
             .ResponseEnabled = RESP_ENAB.OFF
             .ResponseUsed = RESP_USED.NOTUSED
             .StartHighLight = 0.0#
-            .StopHighLight = 10000
+            .StopHighLight = DEFAULT_TRACE_LEN
             .SwpIdx = SWP_TIME_IDX.ST_10000
             ' sweepTime must already be filled and indexed by SWP_TIME_IDX values.
             .SwpTime = sweepTime(SWP_TIME_IDX.ST_10000)
@@ -403,7 +403,7 @@ Partial Public Class frmMain
             ' For LB680A the -45 dBm goes into the form's threshold field and the button text, and
             ' ThrshldVal is left as it was. Other models get DEFAULT_THRESHOLD (-65 dBm).
             If MN = GblNotation.MODEL_NUMBER.LB680A Then
-                Me.threshold = -45.0#
+                Me.threshold = DEFAULT_THRESHOLD_LB680A
                 tsbtnThreshold.Text = String.Format(Me.tsbtnThreshold.Tag.ToString & "{0,8:F3} dBm", threshold)
             Else
                 .ThrshldVal = DEFAULT_THRESHOLD
@@ -422,7 +422,7 @@ Partial Public Class frmMain
 
             'use the default font style and size.
 
-            tvResults.Font = New Font(DEFAULT_FONT_NAME, 9)
+            tvResults.Font = New Font(DEFAULT_FONT_NAME, DEFAULT_FONT_SIZE)
             If gridPanorama.HorizontalDivisions = 1 Then
                 tsmiGridOff.PerformClick()
             End If
