@@ -602,8 +602,7 @@ Partial Public Class frmMain
                                     Dim tmpS As String
                                     Dim aPk As Object = 0.0
                                     Dim aPls As Object = 0.0
-                                    Dim aCf As Object = 0.0
-                                    Dim Measxx As Double = 0.0
+                                    Dim aCf As Double = 0.0
                                     Dim olbl As System.Windows.Forms.ToolStripTextBox
 
                                     ' IdxG runs from 0 to 4, so IdxG + 1 is always 1 to 5 and
@@ -629,14 +628,14 @@ Partial Public Class frmMain
                                     olbl.Tag = MEAS.PLSPWR
                                     GetGateMeasurement((IdxG + 1), aPls, MEAS.PLSPWR)
                                     olbl.Tag = MEAS.CF
-                                    GetGateMeasurement((IdxG + 1), Measxx, MEAS.CF)
+                                    GetGateMeasurement((IdxG + 1), aCf, MEAS.CF)
                                     olbl.Tag = MEAS.POWER_SET
 
                                     ' Order is pulse power, peak power, then crest factor.
                                     tmpS = tvResults.Nodes(2).Nodes(IdxG).Nodes(0).Tag.ToString & _
                                            IIf(Double.IsNaN(aPls) Or Double.IsInfinity(aPls), "--.--, ", String.Format("{0,8:F3}dBm,", aPls)) & _
                                            IIf(Double.IsNaN(aPk) Or Double.IsInfinity(aPk), "--.--, ", String.Format("{0,8:F3}dBm,", aPk)) & _
-                                           IIf(Double.IsNaN(Measxx) Or Double.IsInfinity(Measxx), "--.--, ", String.Format("{0,8:F3}db", Measxx))
+                                           IIf(Double.IsNaN(aCf) Or Double.IsInfinity(aCf), "--.--, ", String.Format("{0,8:F3}db", aCf))
 
                                     ' The node text is only assigned when the string has changed,
                                     ' so an unchanged reading does not rewrite the node on every
@@ -647,7 +646,6 @@ Partial Public Class frmMain
                                     Dim tmpS As String
                                     Dim aw As Object = 0.0
                                     Dim apr As Object = 0.0
-                                    Dim afr As Object = 0.0
                                     Dim Frd As Double = 0.0
                                     Dim olbl As System.Windows.Forms.ToolStripTextBox
                                     Select Case IdxG + 1
@@ -726,7 +724,7 @@ Partial Public Class frmMain
                             End Select
                         End If
                         If Not tvResults.Nodes(2).Nodes(IdxG).IsExpanded Then
-                            '     Not Expanded so we have to see something in the Gate line. Measxx contains the calculated gate value
+                            '     Not Expanded so we have to see something in the Gate line. Measx contains the calculated gate value
                             '     and the aMeas contains the measurement type that corresponds to the value.
                             tvResults.Nodes(2).Nodes(IdxG).Text = tvResults.Nodes(2).Nodes(IdxG).Tag.ToString.Substring(5) & ": " & gateMeas(aMeas) & ": " & Trim(tvResults.Nodes(2).Nodes(IdxG).Nodes(0).Text)
                         End If

@@ -172,11 +172,9 @@ Partial Public Class frmMain
                         ' calls under Option Strict Off.
                         Dim pk As Object
                         Dim Pls As Object
-                        Dim avg As Object
                         Dim CF As Double
                         pk = 0.0
                         Pls = 0.0
-                        avg = 0.0
                         CF = 0.0
                         ' The gate index must be 1 to 5. Any other value leaves txbTarget as
                         ' Nothing, and the Tag write below throws.
@@ -211,11 +209,9 @@ Partial Public Class frmMain
                     Case MEAS.TIME_FREQ_SET
                         Dim PW As Object
                         Dim PRT As Object
-                        Dim pk As Object
                         Dim PRF As Double
                         PW = 0.0
                         PRT = 0.0
-                        pk = 0.0
                         PRF = 0.0
                         Select Case m_idxActiveGate
                             Case 1

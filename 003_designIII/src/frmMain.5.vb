@@ -431,9 +431,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' This local pts hides the form's pts field for the rest of the method, so the field is
-        ' not touched here.
-        Dim pts() As PointF
+        Dim pks() As PointF
 
         Dim curMrkPt As PointF
 
@@ -447,18 +445,18 @@ Partial Public Class frmMain
 
 
         If (thresholdstate) Then
-            pts = gridMeasure.AllPeaksAscendingThreshold(threshold)
+            pks = gridMeasure.AllPeaksAscendingThreshold(threshold)
         Else
-            pts = gridMeasure.AllPeaksAscending()
+            pks = gridMeasure.AllPeaksAscending()
         End If
 
-        If (pts.Length > 0) Then
+        If (pks.Length > 0) Then
             Dim idxPks As Long = -1
-            For i As Long = 0 To UBound(pts)
+            For i As Long = 0 To UBound(pks)
                 ' The list is ascending in amplitude, so the first peak strictly above the marker
                 ' is the next higher one. Peaks of equal height are skipped, and at the highest
                 ' peak nothing moves.
-                If (pts(i).Y > curMrkPt.Y) Then
+                If (pks(i).Y > curMrkPt.Y) Then
                     idxPks = i
                     Exit For
                 End If
@@ -467,11 +465,11 @@ Partial Public Class frmMain
             If (idxPks >= 0) Then
 
                 If (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Location) Then
-                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
                 ElseIf (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Delta) Then
-                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
                 End If
                 UpdateHighlightAndActiveMarkerNotation()
                 RefreshGrids()
@@ -485,8 +483,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' This local pts hides the form's pts field within this method.
-        Dim pts() As PointF
+        Dim pks() As PointF
 
         Dim curMrkPt As PointF
 
@@ -499,17 +496,17 @@ Partial Public Class frmMain
         End If
 
         If (thresholdstate = False) Then
-            pts = gridMeasure.AllPeaks()
+            pks = gridMeasure.AllPeaks()
         Else
-            pts = gridMeasure.AllPeaksThreshold(threshold)
+            pks = gridMeasure.AllPeaksThreshold(threshold)
         End If
 
-        If (pts.Length > 0) Then
+        If (pks.Length > 0) Then
             Dim idxPks As Long = -1
-            For i As Long = 0 To UBound(pts)
+            For i As Long = 0 To UBound(pks)
                 ' Taking the first peak below the marker as the next lower one relies on this list
                 ' running from highest to lowest.
-                If (pts(i).Y < curMrkPt.Y) Then
+                If (pks(i).Y < curMrkPt.Y) Then
                     idxPks = i
                     Exit For
                 End If
@@ -518,11 +515,11 @@ Partial Public Class frmMain
             If (idxPks >= 0) Then
 
                 If (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Location) Then
-                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
                 ElseIf (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Delta) Then
-                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
                 End If
                 UpdateHighlightAndActiveMarkerNotation()
                 RefreshGrids()
@@ -597,8 +594,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' This local pts hides the form's pts field within this method.
-        Dim pts() As PointF
+        Dim pks() As PointF
 
         Dim curMrkPt As PointF
 
@@ -611,18 +607,18 @@ Partial Public Class frmMain
         End If
 
         If (thresholdstate) Then
-            pts = gridMeasure.AllPeakTimeInverseSortThreshold(threshold)
+            pks = gridMeasure.AllPeakTimeInverseSortThreshold(threshold)
         Else
-            pts = gridMeasure.AllPeakTimeInverseSort()
+            pks = gridMeasure.AllPeakTimeInverseSort()
         End If
 
 
-        If (pts.Length > 0) Then
+        If (pks.Length > 0) Then
             Dim idxPks As Long = -1
-            For i As Long = 0 To UBound(pts)
+            For i As Long = 0 To UBound(pks)
                 ' Peaks come latest first, so the first one earlier than the marker is the nearest
                 ' on the left.
-                If (curMrkPt.X > pts(i).X) Then
+                If (curMrkPt.X > pks(i).X) Then
                     idxPks = i
                     Exit For
                 End If
@@ -631,11 +627,11 @@ Partial Public Class frmMain
             If (idxPks >= 0) Then
 
                 If (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Location) Then
-                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
                 ElseIf (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Delta) Then
-                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
                 End If
                 UpdateHighlightAndActiveMarkerNotation()
                 RefreshGrids()
@@ -649,8 +645,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' This local pts hides the form's pts field within this method.
-        Dim pts() As PointF
+        Dim pks() As PointF
 
         Dim curMrkPt As PointF
 
@@ -661,18 +656,18 @@ Partial Public Class frmMain
         End If
 
         If (thresholdstate) Then
-            pts = gridMeasure.AllPeakTimeSortThreshold(threshold)
+            pks = gridMeasure.AllPeakTimeSortThreshold(threshold)
         Else
-            pts = gridMeasure.AllPeakTimeSort()
+            pks = gridMeasure.AllPeakTimeSort()
         End If
 
 
-        If (pts.Length > 0) Then
+        If (pks.Length > 0) Then
             Dim idxPks As Long = -1
-            For i As Long = 0 To UBound(pts)
+            For i As Long = 0 To UBound(pks)
                 ' Peaks come earliest first, so the first one later than the marker is the nearest
                 ' on the right.
-                If (curMrkPt.X < pts(i).X) Then
+                If (curMrkPt.X < pks(i).X) Then
                     idxPks = i
                     Exit For
                 End If
@@ -681,11 +676,11 @@ Partial Public Class frmMain
             If (idxPks >= 0) Then
 
                 If (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Location) Then
-                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.MkrPos(m_idxActiveMarker - 1) = pks(idxPks)
                 ElseIf (gridMeasure.MarkerState(m_idxActiveMarker - 1) = CGrid.Markers.MkrStates.Delta) Then
-                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
-                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pts(idxPks)
+                    gridMeasure.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
+                    gridPanorama.DltaMkrAbsPos(m_idxActiveMarker - 1) = pks(idxPks)
                 End If
                 UpdateHighlightAndActiveMarkerNotation()
                 RefreshGrids()
@@ -778,28 +773,26 @@ Partial Public Class frmMain
 
     Private Sub TurnGateOn(ByVal gateIdx As Long)
 
-        Dim pts(1) As Single
+        Dim sides(1) As Single
 
         ' Indices outside 1 to 5 are ignored. A new gate starts with both edges at the middle of
         ' the measure grid's time span, for example 25 for a span of 0 to 50.
         If (gateIdx > 0) And (gateIdx <= CGrid.Gates.MAX_GATES) Then
             mode = PTR_MODE.GATES
 
-            pts(0) = gridMeasure.GridDefinitionTmAmp(0) + ((gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0)) / 2)
-            pts(1) = gridMeasure.GridDefinitionTmAmp(0) + ((gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0)) / 2)
+            sides(0) = gridMeasure.GridDefinitionTmAmp(0) + ((gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0)) / 2)
+            sides(1) = gridMeasure.GridDefinitionTmAmp(0) + ((gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0)) / 2)
 
             m_idxActiveGate = gateIdx
             ' The grid numbers gates from 0, while m_idxActiveGate counts from 1.
             gridMeasure.ActiveGate = m_idxActiveGate - 1
-            gridMeasure.GateOn(m_idxActiveGate - 1, pts)
+            gridMeasure.GateOn(m_idxActiveGate - 1, sides)
             SetPointerMode(PTR_MODE.GATES)
 
         End If
     End Sub
 
     Private Sub TurnGateOff(ByVal gateIdx As Long)
-
-        Dim pts(1) As Single
 
         If (gateIdx > 0) And (gateIdx <= CGrid.Gates.MAX_GATES) Then
             gridMeasure.GateOff(gateIdx - 1)

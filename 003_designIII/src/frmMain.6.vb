@@ -749,7 +749,6 @@ Partial Public Class frmMain
     Private Sub tsmiMrkrOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiMrkrOff.Click
         If Not (IsNothing(sender) = True) Then
             If TypeOf sender Is System.Windows.Forms.ToolStripMenuItem Then
-                Dim tsBtnNml As System.Windows.Forms.ToolStripMenuItem = CType(sender, System.Windows.Forms.ToolStripMenuItem)
                 ' These go through PerformClick on the matching toolbar marker item, so its
                 ' own handler does the work. When no marker is active, nothing happens.
                 Select Case m_idxActiveMarker
@@ -775,7 +774,6 @@ Partial Public Class frmMain
         'This sub sets up the Marker dropped down menu with the data from the specified marker added.
         If Not (IsNothing(sender) = True) Then
             If TypeOf sender Is System.Windows.Forms.ToolStripMenuItem Then
-                Dim tsBtnNml As System.Windows.Forms.ToolStripMenuItem = CType(sender, System.Windows.Forms.ToolStripMenuItem)
                 Dim mkrDDBtnNml As ToolStripDropDownButton ' this is a MkrBtn
                 Select Case m_idxActiveMarker
                     Case 1
@@ -805,7 +803,6 @@ Partial Public Class frmMain
     Private Sub tsmiMrkrDelta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiMrkrDelta.Click
         If Not (IsNothing(sender) = True) Then
             If TypeOf sender Is System.Windows.Forms.ToolStripMenuItem Then
-                Dim tsBtnDelta As System.Windows.Forms.ToolStripMenuItem = CType(sender, System.Windows.Forms.ToolStripMenuItem)
                 Select Case m_idxActiveMarker
                     Case 1
                         mnuMkr1Dlt.PerformClick()

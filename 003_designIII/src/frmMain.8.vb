@@ -75,13 +75,9 @@ Partial Public Class frmMain
                     pts(i).X = CSng(i * m_copyOfStateIn.SwpTime / UBound(pts))
                 Next
             End If
-            Dim L1 As Integer = UBound(pts)
-            Dim L2 As Integer = UBound(m_copyOfStateIn.tr)
             ' Only Y is written here, and each point keeps its X. The loop
             ' runs over pts, so pts and tr must have the same upper bound after the resize above.
             For j As Long = LBound(pts) To UBound(pts)
-                Dim ix As Long = j
-                Dim ixMax As Long = UBound(m_copyOfStateIn.tr)
                 pts(CInt(j)).Y = CSng(m_copyOfStateIn.tr(CInt(j)))
             Next
 
@@ -407,8 +403,7 @@ Partial Public Class frmMain
                             ' that restore must stay last.
                             Case MEAS.POWER_SET
                                 Dim pkpow = 0.0
-                                Dim avgpow = 0.0
-                                Dim duty = 0.0
+                                Dim plspow = 0.0
                                 Dim crf As Double = 0.0
 
                                 'determine which gate and change its cool-label to MEAS.PKPWR
@@ -427,26 +422,25 @@ Partial Public Class frmMain
                                 GetGateMeasurement(ix + 1, pkpow, MEAS.PKPWR)
 
                                 measBox.Tag = MEAS.PLSPWR
-                                GetGateMeasurement(ix + 1, avgpow, MEAS.PLSPWR)
+                                GetGateMeasurement(ix + 1, plspow, MEAS.PLSPWR)
 
                                 measBox.Tag = MEAS.CF
                                 GetGateMeasurement(ix + 1, crf, MEAS.CF)
 
                                 measBox.Tag = MEAS.POWER_SET
 
-                                ' The row lists pulse power (read into avgpow), then peak power,
+                                ' The row lists pulse power (read into plspow), then peak power,
                                 ' then crest factor.
                                 s = tvResults.Nodes(2).Nodes(ix).Nodes(0).Tag.ToString &
-                                IIf(Double.IsNaN(avgpow) Or Double.IsInfinity(avgpow), "--.--, ", String.Format("{0:F3}dBm,", avgpow)) &
+                                IIf(Double.IsNaN(plspow) Or Double.IsInfinity(plspow), "--.--, ", String.Format("{0:F3}dBm,", plspow)) &
                                 IIf(Double.IsNaN(pkpow) Or Double.IsInfinity(pkpow), "--.--, ", String.Format("{0:F3}dBm,", pkpow)) &
                                 IIf(Double.IsNaN(crf) Or Double.IsInfinity(crf), "--.--, ", String.Format("{0:F3}dB", crf))
                                 If s <> tvResults.Nodes(2).Nodes(ix).Nodes(0).Text Then tvResults.Nodes(2).Nodes(ix).Nodes(0).Text = s
 
                             Case MEAS.TIME_FREQ_SET
-                                Dim crf = 0.0
                                 Dim pw = 0.0
                                 Dim prt = 0.0
-                                Dim amem As Double = 0.0
+                                Dim prf As Double = 0.0
 
                                 Dim measBox As ToolStripTextBox
                                 Select Case ix + 1
@@ -464,7 +458,7 @@ Partial Public Class frmMain
                                 GetGateMeasurement(ix + 1, prt, MEAS.PRT)
 
                                 measBox.Tag = MEAS.FREQ
-                                GetGateMeasurement(ix + 1, amem, MEAS.FREQ)
+                                GetGateMeasurement(ix + 1, prf, MEAS.FREQ)
 
                                 measBox.Tag = MEAS.TIME_FREQ_SET
 
@@ -473,14 +467,14 @@ Partial Public Class frmMain
                                 s = tvResults.Nodes(2).Nodes(ix).Nodes(0).Tag.ToString &
                                 IIf(Double.IsNaN(pw) Or Double.IsInfinity(pw), "--.--, ", String.Format("{0:F3} usec,", pw)) &
                                 IIf(Double.IsNaN(prt) Or Double.IsInfinity(prt), "--.--, ", String.Format("{0:F3} usec,", prt)) &
-                                IIf(Double.IsNaN(amem) Or Double.IsInfinity(amem), "--.--, ", String.Format("{0:F3} kHz", amem / 1000.0))
+                                IIf(Double.IsNaN(prf) Or Double.IsInfinity(prf), "--.--, ", String.Format("{0:F3} kHz", prf / 1000.0))
                                 If s <> tvResults.Nodes(2).Nodes(ix).Nodes(0).Text Then tvResults.Nodes(2).Nodes(ix).Nodes(0).Text = s
 
                             Case MEAS.MIXED_SET
                                 Dim pkpow = 0.0
                                 Dim crf = 0.0
-                                Dim prt = 0.0
-                                Dim amem As Double = 0.0
+                                Dim pw = 0.0
+                                Dim prf As Double = 0.0
 
                                 Dim measBox As ToolStripTextBox
                                 Select Case ix + 1
@@ -498,20 +492,20 @@ Partial Public Class frmMain
                                 GetGateMeasurement(ix + 1, crf, MEAS.CF)
 
                                 measBox.Tag = MEAS.PULSE_WIDTH
-                                ' The third value is the pulse width, read into prt and shown in
+                                ' The third value is the pulse width, read into pw and shown in
                                 ' uSec.
-                                GetGateMeasurement(ix + 1, prt, MEAS.PULSE_WIDTH)
+                                GetGateMeasurement(ix + 1, pw, MEAS.PULSE_WIDTH)
 
                                 measBox.Tag = MEAS.FREQ
-                                GetGateMeasurement(ix + 1, amem, MEAS.FREQ)
+                                GetGateMeasurement(ix + 1, prf, MEAS.FREQ)
 
                                 measBox.Tag = MEAS.MIXED_SET
 
                                 s = tvResults.Nodes(2).Nodes(ix).Nodes(0).Tag.ToString &
                                 IIf(Double.IsNaN(pkpow) Or Double.IsInfinity(pkpow), "--.--, ", String.Format("{0:F3} dBm,", pkpow)) &
                                 IIf(Double.IsNaN(crf) Or Double.IsInfinity(crf), "--.--, ", String.Format("{0:F3} dB,", crf)) &
-                                IIf(Double.IsNaN(prt) Or Double.IsInfinity(prt), "--.--, ", String.Format("{0:F3} uSec,", prt)) &
-                                IIf(Double.IsNaN(amem) Or Double.IsInfinity(amem), "--.--, ", String.Format("{0:F3} kHz", amem / 1000.0))
+                                IIf(Double.IsNaN(pw) Or Double.IsInfinity(pw), "--.--, ", String.Format("{0:F3} uSec,", pw)) &
+                                IIf(Double.IsNaN(prf) Or Double.IsInfinity(prf), "--.--, ", String.Format("{0:F3} kHz", prf / 1000.0))
 
                                 If s <> tvResults.Nodes(2).Nodes(ix).Nodes(0).Text Then tvResults.Nodes(2).Nodes(ix).Nodes(0).Text = s
                         End Select
