@@ -716,9 +716,9 @@ Partial Public Class frmMain
         gridPanorama.NotationVisibility(2, 4) = (gridPanorama.VerticalDivisions > 1)
         gridPanorama.NotationPrefix(2, 4) = " "
         gridPanorama.NotationSuffix(2, 4) = " dB/Div"
-        gridPanorama.NotationText(4, 1) = (System.Math.Round(CType(gridPanorama.GridDefinitionTmAmp(0) * 1.0F, Double), 3)).ToString()
+        gridPanorama.NotationText(4, 1) = (System.Math.Round(gridPanorama.GridDefinitionTmAmp(0) * 1.0F, 3)).ToString()
         gridPanorama.NotationSuffix(4, 1) = " usec"
-        gridPanorama.NotationText(4, 3) = (System.Math.Round(CType(gridPanorama.GridDefinitionTmAmp(2) * 1.0F, Double), 3)).ToString()
+        gridPanorama.NotationText(4, 3) = (System.Math.Round(gridPanorama.GridDefinitionTmAmp(2) * 1.0F, 3)).ToString()
         gridPanorama.NotationSuffix(4, 3) = " usec"
         ' The per-division time label is shown only when there is more than one horizontal
         ' division.
@@ -731,9 +731,9 @@ Partial Public Class frmMain
         gridMeasure.NotationVisibility(2, 4) = (gridMeasure.VerticalDivisions > 1)
         gridMeasure.NotationPrefix(2, 4) = " "
         gridMeasure.NotationSuffix(2, 4) = " dB/Div"
-        gridMeasure.NotationText(4, 1) = (System.Math.Round(CType(gridMeasure.GridDefinitionTmAmp(0) * 1.0F, Double), 3)).ToString()
+        gridMeasure.NotationText(4, 1) = (System.Math.Round(gridMeasure.GridDefinitionTmAmp(0) * 1.0F, 3)).ToString()
         gridMeasure.NotationSuffix(4, 1) = " usec"
-        gridMeasure.NotationText(4, 3) = (System.Math.Round(CType(gridMeasure.GridDefinitionTmAmp(2) * 1.0F, Double), 3)).ToString()
+        gridMeasure.NotationText(4, 3) = (System.Math.Round(gridMeasure.GridDefinitionTmAmp(2) * 1.0F, 3)).ToString()
         gridMeasure.NotationSuffix(4, 3) = " usec"
         gridMeasure.NotationVisibility(4, 2) = (gridMeasure.HorizontalDivisions > 1)
         gridMeasure.NotationText(4, 2) = (System.Math.Round((CType(gridMeasure.GridDefinitionTmAmp(2) - gridMeasure.GridDefinitionTmAmp(0), Double) / (gridMeasure.HorizontalDivisions) * 1.0F), 3)).ToString()

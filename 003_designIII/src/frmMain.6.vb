@@ -50,7 +50,7 @@ Partial Public Class frmMain
         tmrMeasUpdate()
 
 #Region " Setting Highlight "
-        tmpHiLite = CType(gridPanorama.GridDisplayCoordinatesPxl, RectangleF)
+        tmpHiLite = gridPanorama.GridDisplayCoordinatesPxl
         subTraceStart = CInt(SRState(REG_INDEX).StartHighLight)
         subTraceStop = CInt(SRState(REG_INDEX).StopHighLight)
         ' This is the fraction of the trace covered by the stored highlight. For example,
@@ -64,14 +64,14 @@ Partial Public Class frmMain
         ' and a 500-pixel grid, that is 100 / 999 * 500, about 50 pixels in from the grid's
         ' left edge.
         tmpHiLite.X = CSng(gridPanorama.GridDisplayCoordinatesPxl.Location.X + (subTraceStart / UBound(pts)) * gridPanorama.GridDisplayCoordinatesPxl.Size.Width)
-        tmpHiLite.Y = CSng(gridPanorama.GridDisplayCoordinatesPxl.Top)
-        tmpHiLite.Height = CSng(gridPanorama.GridDisplayCoordinatesPxl.Height)
+        tmpHiLite.Y = gridPanorama.GridDisplayCoordinatesPxl.Top
+        tmpHiLite.Height = gridPanorama.GridDisplayCoordinatesPxl.Height
         ' setting the highlighted rectangle in the panorama grid is currently the only 
         ' part of the code that triggers the creation of the pts array. It is really the creation
         ' of the highlight pts that triggers the sub trace creation - essentially all other parts
         ' of this sub are dependant. 
         gridPanorama.SetHighlightedRectangle( _
-             CBool(IIf((lenPts < 0.999999), True, False)), tmpHiLite)
+             (lenPts < 0.999999), tmpHiLite)
 
         ' The sub trace is built from subTraceStart and subTraceStop, so it has to come after
         ' those values and the highlight have been set.
@@ -183,7 +183,7 @@ Partial Public Class frmMain
                 ' activated at its stored edges and those edges are applied again afterwards.
                 gridMeasure.GatePosition(i) = tmpGat
                 If (skipMkrSetting = False) Then
-                    gridMeasure.ActivateGate(CType(i, Object))
+                    gridMeasure.ActivateGate(i)
                 End If
 
                 gridMeasure.GatePosition(i) = tmpGat
@@ -196,7 +196,7 @@ Partial Public Class frmMain
 
         ' The timers go back to the sweep mode that contSweep holds.
         tmrMeas.Enabled = contSweep
-        tmrSingleSweep.Enabled = CBool(IIf(tmrMeas.Enabled = True, False, True))
+        tmrSingleSweep.Enabled = Not tmrMeas.Enabled
     End Sub
 #End Region
     Private Sub tsmiStore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiStore.Click
@@ -378,7 +378,7 @@ Partial Public Class frmMain
         tmrSingleSweep.Enabled = False
 #End Region
 
-        tmrSingleSweep.Enabled = CBool(IIf(tmrMeas.Enabled = True, False, True))
+        tmrSingleSweep.Enabled = Not tmrMeas.Enabled
         ' ReaderWriterLock throws if the lock is not granted within 5 seconds. In that case
         ' the filter is not stored and the timers stay stopped.
         rwlStateOut.AcquireWriterLock(5000)
@@ -388,7 +388,7 @@ Partial Public Class frmMain
         ' The continuous timer follows contSweep, and the single-sweep timer is its inverse,
         ' so only one of them runs.
         tmrMeas.Enabled = contSweep
-        tmrSingleSweep.Enabled = CBool(IIf(tmrMeas.Enabled = True, False, True))
+        tmrSingleSweep.Enabled = Not tmrMeas.Enabled
 
     End Sub
     ''' <summary>
@@ -406,7 +406,7 @@ Partial Public Class frmMain
 
         rwlStateOut.ReleaseWriterLock()
         tmrMeas.Enabled = contSweep
-        tmrSingleSweep.Enabled = CBool(IIf(tmrMeas.Enabled = True, False, True))
+        tmrSingleSweep.Enabled = Not tmrMeas.Enabled
 
     End Sub
 
@@ -558,67 +558,67 @@ Partial Public Class frmMain
             Select Case CLng(MeasTextBox.Tag)
 
 
-                Case CLng(MEAS.OFF)
+                Case MEAS.OFF
                     MeasTextBox.Text = MEAS.OFF.ToString
-                Case CLng(MEAS.RISE_TIME)
+                Case MEAS.RISE_TIME
                     rsltType = MEAS.RISE_TIME
 
                     measRslt = RiseTime(tmpLt, tmpRt)
 
-                Case CLng(MEAS.FALL_TIME)
+                Case MEAS.FALL_TIME
                     rsltType = MEAS.FALL_TIME
                     measRslt = FallTime(tmpLt, tmpRt)
 
-                Case CLng(MEAS.PULSE_WIDTH)
+                Case MEAS.PULSE_WIDTH
                     rsltType = MEAS.PULSE_WIDTH
                     measRslt = PulseWidth(tmpLt, tmpRt)
 
-                Case CLng(MEAS.PLSPWR)
+                Case MEAS.PLSPWR
                     rsltType = MEAS.PLSPWR
                     measRslt = PulsePower(tmpLt, tmpRt)
 
-                Case CLng(MEAS.PRT)
+                Case MEAS.PRT
                     rsltType = MEAS.PRT
                     measRslt = PRT(tmpLt, tmpRt)
 
-                Case CLng(MEAS.FREQ)
+                Case MEAS.FREQ
                     rsltType = MEAS.FREQ
                     measRslt = Freq(tmpLt, tmpRt)
 
-                Case CLng(MEAS.CF)
+                Case MEAS.CF
                     rsltType = MEAS.CF
                     measRslt = CrestFactor(tmpLt, tmpRt)
 
-                Case CLng(MEAS.PKPWR)
+                Case MEAS.PKPWR
                     rsltType = MEAS.PKPWR
                     measRslt = PeakPower(tmpLt, tmpRt)
 
-                Case CLng(MEAS.DROOP)
+                Case MEAS.DROOP
                     rsltType = MEAS.DROOP
                     measRslt = Droop(tmpLt, tmpRt)
 
-                Case CLng(MEAS.AVGPWR)
+                Case MEAS.AVGPWR
                     rsltType = MEAS.AVGPWR
                     measRslt = AveragePower(tmpLt, tmpRt)
 
-                Case CLng(MEAS.DUTYCYCLE)
+                Case MEAS.DUTYCYCLE
                     rsltType = MEAS.DUTYCYCLE
                     measRslt = DutyCycle(tmpLt, tmpRt)
 
-                Case CLng(MEAS.OVERSHOOT)
+                Case MEAS.OVERSHOOT
                     rsltType = MEAS.OVERSHOOT
                     measRslt = OverShoot(tmpLt, tmpRt)
 
                 ' The set entries only report their type, and their result is always 0.
-                Case CLng(MEAS.POWER_SET)
+                Case MEAS.POWER_SET
                     rsltType = MEAS.POWER_SET
                     measRslt = 0
 
-                Case CLng(MEAS.TIME_FREQ_SET)
+                Case MEAS.TIME_FREQ_SET
                     rsltType = MEAS.TIME_FREQ_SET
                     measRslt = 0
 
-                Case CLng(MEAS.MIXED_SET)
+                Case MEAS.MIXED_SET
                     rsltType = MEAS.MIXED_SET
                     measRslt = 0
             End Select
@@ -723,7 +723,7 @@ Partial Public Class frmMain
                 Next
 
                 'Activate the gate
-                gridMeasure.ActivateGate(CType(m_idxActiveGate - 1, Object))
+                gridMeasure.ActivateGate(m_idxActiveGate - 1)
                 ' The grid gate index is 0-based, while the button index is 1-based.
                 ActivateGateButton(m_idxActiveGate)
             End If
@@ -890,7 +890,7 @@ Partial Public Class frmMain
 
         End Select
         ' gateIdx is 1 to 5, and the grid uses gateIdx - 1.
-        gridMeasure.ActivateGate(CType(gateIdx - 1, Object))
+        gridMeasure.ActivateGate(gateIdx - 1)
 
         SetGateButtonOn(gateBtn)
         ' This is stored 1-based, matching tvResults_NodeMouseClick.

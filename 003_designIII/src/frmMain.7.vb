@@ -50,7 +50,7 @@ Partial Public Class frmMain
         ' with Tag 5 gives 305. Sibling items in each gate drop-down must carry Tags in this same
         ' encoding, or none of them will match below. Tags must stay below 100, or one gate's code
         ' runs into the next gate's range.
-        gateRunMenu = CInt((ActiveGateIdx * 100) + CInt(mnuItm.Tag))
+        gateRunMenu = (ActiveGateIdx * 100) + CInt(mnuItm.Tag)
         ' The second argument is True only when the clicked item is tsmiOff itself.
         GateStateChanges(gateRunMenu, mnuItm.Equals(tsmiOff))
 

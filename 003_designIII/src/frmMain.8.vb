@@ -302,7 +302,7 @@ Partial Public Class frmMain
                     If saveLo > saveHi Then
                         Dim t As Double = saveLo
                         saveLo = saveHi
-                        saveHi = CDbl(t)
+                        saveHi = t
                     End If
 
                     s = tvResults.Nodes(2).Nodes(ix).Tag.ToString & ": " & gateMeas(measKind)
