@@ -16,15 +16,15 @@ Partial Public Class frmMain
         MEASURE_TRACE
         GATE_A
         GATE_B
-        CATE_C
-        CATE_D
-        CATE_E
+        GATE_C
+        GATE_D
+        GATE_E
     End Enum
 
     Private Enum TB_ICONS
         NO_MKR
         NML_MKR
-        DLT_MRK
+        DLT_MKR
         HI_LITE
         MARKERS
         GATES

@@ -414,7 +414,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SetMkrButtonDelta(ByVal btn As ToolStripDropDownButton)
-        SetMkrButton(btn, CGrid.Markers.MkrStates.DELTA, TB_ICONS.DLT_MRK)
+        SetMkrButton(btn, CGrid.Markers.MkrStates.DELTA, TB_ICONS.DLT_MKR)
     End Sub
 
     Private Sub SetMkrButtonInactive(ByVal btn As ToolStripDropDownButton)

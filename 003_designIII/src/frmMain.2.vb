@@ -86,11 +86,11 @@ Partial Public Class frmMain
                                       DEFAULT_TRACE_LEN}
 
     ''' <summary>
-    ''' The 16 entries follow a 1-2-5 sequence. Slot 6 reuses DEFAULT_SWEP_TIME, so changing that
+    ''' The 16 entries follow a 1-2-5 sequence. Slot 6 reuses DEFAULT_SWEEP_TIME, so changing that
     ''' constant also changes this table.
     ''' </summary>
     Private sweepTime() As Long = {10, 20, 50, 100, _
-                                   200, 500, DEFAULT_SWEP_TIME, 2000, _
+                                   200, 500, DEFAULT_SWEEP_TIME, 2000, _
                                    5000, 10000, 20000, 50000, _
                                    100000, 200000, 500000, 1000000}
 
@@ -174,7 +174,7 @@ Partial Public Class frmMain
     Private blnShowMeasNotation As Boolean = True
     Private blnSweepOutOfCal As Boolean = False
     Private blnDoNotShowOutOfCalMsgAgain As Boolean = False
-    Private blnFitlersOn As Boolean = True
+    Private blnFiltersOn As Boolean = True
     Private autoMeasRslt As New CAutoMeasureResult
 
 #End Region

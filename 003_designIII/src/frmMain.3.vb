@@ -222,7 +222,7 @@ Partial Public Class frmMain
 
                         Case CDF_DATA_SOURCE.GATE_A
                             ' GateState and SidePos take a zero-based gate index: 0 for GATE_A
-                            ' through 4 for CATE_E.
+                            ' through 4 for GATE_E.
                             If gridMeasure.GateState(0) <> CGrid.Gates.GATE_STATES.NORMAL Then
                                 ' Do not add data
 
@@ -284,7 +284,7 @@ Partial Public Class frmMain
                                 AddCDFData(measPts)
                             End If
 
-                        Case CDF_DATA_SOURCE.CATE_C
+                        Case CDF_DATA_SOURCE.GATE_C
                             If gridMeasure.GateState(2) <> CGrid.Gates.GATE_STATES.NORMAL Then
                                 ' Do not add data
 
@@ -313,7 +313,7 @@ Partial Public Class frmMain
                                 AddCDFData(measPts)
                             End If
 
-                        Case CDF_DATA_SOURCE.CATE_D
+                        Case CDF_DATA_SOURCE.GATE_D
                             If gridMeasure.GateState(3) <> CGrid.Gates.GATE_STATES.NORMAL Then
                                 ' Do not add data
 
@@ -341,7 +341,7 @@ Partial Public Class frmMain
                                 AddCDFData(measPts)
                             End If
 
-                        Case CDF_DATA_SOURCE.CATE_E
+                        Case CDF_DATA_SOURCE.GATE_E
                             If gridMeasure.GateState(4) <> CGrid.Gates.GATE_STATES.NORMAL Then
                                 ' Do not add data
 

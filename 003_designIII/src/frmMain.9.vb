@@ -359,8 +359,8 @@ Partial Public Class frmMain
             .AvgMode = AVG_MODE.AUTO_RESET
             .DlyState = DLY_STATE.OFF
             .DlyVal = 0
-            ' The Filter/Poles pair depends on blnFitlersOn: 1/0 without filters, 9/2 with them.
-            If Not blnFitlersOn Then
+            ' The Filter/Poles pair depends on blnFiltersOn: 1/0 without filters, 9/2 with them.
+            If Not blnFiltersOn Then
                 .Filter = FLT_IDX.F_100K
                 .Poles = 0
             Else

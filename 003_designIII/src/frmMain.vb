@@ -141,7 +141,7 @@ Partial Public Class frmMain
     ''' time, is at least this value.
     ''' </summary>
     Private Const DEFAULT_FREQ As Double = 1000000000.0
-    Private Const DEFAULT_SWEP_TIME As Long = 1000
+    Private Const DEFAULT_SWEEP_TIME As Long = 1000
     Private Const DEFAULT_TRG_LVL As Double = -45.0
     Private Const DEFAULT_TRACE_LEN As Long = 10000
 
