@@ -34,8 +34,8 @@ Partial Public Class frmMain
     Private Current_Ref_Level As Double = Me.DEFAULT_REF_LEVEL
 
     Private DEFAULT_NOISE_FLOOR As Double = -80
-    Private REF_LEVEL As Double = 20 'in dBm
-    Private NOISE_FLOOR As Double = -80 'in dBm
+    Private REF_LEVEL As Double = DEFAULT_REF_LEVEL 'in dBm
+    Private NOISE_FLOOR As Double = DEFAULT_NOISE_FLOOR 'in dBm
     Private SingleSweepUpdates As Integer = 0
     Private CDF_CCDF_PDF_Cntr As Integer = 0
     

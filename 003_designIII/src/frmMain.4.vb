@@ -402,15 +402,15 @@ Partial Public Class frmMain
                     subTraceStart = 0
                 End If
                 'the minimum trace window is ten points
-                If subTraceStop - subTraceStart <= 10 Then
-                    If subTraceStop + 10 > pts.GetUpperBound(0) Then
+                If subTraceStop - subTraceStart <= MIN_SPAN Then
+                    If subTraceStop + MIN_SPAN > pts.GetUpperBound(0) Then
                         'EX: if stop is at the last point, extrapolate the start 10 pts before it
                         subTraceStop = pts.GetUpperBound(0)
-                        subTraceStart = pts.GetUpperBound(0) - 10
+                        subTraceStart = pts.GetUpperBound(0) - MIN_SPAN
                     Else
                         ' A stop within ten points of the start takes the first ten points.
-                        subTraceStart = Math.Max(subTraceStop - 10, 0)
-                        subTraceStop = subTraceStart + 10
+                        subTraceStart = Math.Max(subTraceStop - MIN_SPAN, 0)
+                        subTraceStop = subTraceStart + MIN_SPAN
                     End If
                 End If
                 ' Stop is clamped after the minimum-window step, so it can never point past the
@@ -484,12 +484,12 @@ Partial Public Class frmMain
                 _subTraceStart = 0
             End If
             'check to see if the trace window is at least ten pts. long
-            If _subTraceStop - _subTraceStart <= 10 Then
-                If _subTraceStop + 10 > pts.GetUpperBound(0) Then
+            If _subTraceStop - _subTraceStart <= MIN_SPAN Then
+                If _subTraceStop + MIN_SPAN > pts.GetUpperBound(0) Then
                     _subTraceStop = pts.GetUpperBound(0)
-                    _subTraceStart = pts.GetUpperBound(0) - 10
+                    _subTraceStart = pts.GetUpperBound(0) - MIN_SPAN
                 Else
-                    _subTraceStart = _subTraceStop - 10
+                    _subTraceStart = _subTraceStop - MIN_SPAN
                 End If
             End If
             If _subTraceStop > pts.GetUpperBound(0) Then

@@ -385,9 +385,9 @@ Partial Public Class frmMain
             .OffsetState = False
             .OffsetVal = 0.0#
 
-            .RefLvl = 20
+            .RefLvl = DEFAULT_REF_LEVEL
 
-            .RefLvlRngRes = -80
+            .RefLvlRngRes = DEFAULT_NOISE_FLOOR
             ' 202 entries each, indices 0 to 201.
             ReDim .ReponseFreq(201)
             ReDim .ResponseAmp(201)
