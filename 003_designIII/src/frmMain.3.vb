@@ -25,7 +25,6 @@ Partial Public Class frmMain
         ' exits below do.
         HaveMutex = gblSysMeasMtx.WaitOne(0, False) ' Discover if I have the system message mutex
 
-        Static lastStampSeconds As Integer = System.DateTime.Now.Second
         Static Repeating As Boolean = False         ' Repeating = the trigger source has not caused a new measurement from the card since we last measured
         Dim setSystemSweepTime As Boolean
 

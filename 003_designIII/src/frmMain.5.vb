@@ -36,7 +36,6 @@ Partial Public Class frmMain
         ' 0.1 and newSpan 100.
         Dim newSpan As Long = CType((UBound(pts) + 1) * dwnSpanPct, Long)
 
-        Dim x As Double = gridPanorama.HighlightedRectTmAmp().X
         Dim rewindNeeded As Boolean
 
 

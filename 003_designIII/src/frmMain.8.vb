@@ -18,7 +18,6 @@ Partial Public Class frmMain
         ' ReleaseMutex, or threads waiting on it stay blocked.
         Dim m_stateGotByMe As Boolean = gblSysMeasMtx.WaitOne(0, False)
 
-        Static m_lastUpdate As Integer = Now.Second
         Static m_updateInProgress As Boolean = False
 
         If m_stateGotByMe Then
